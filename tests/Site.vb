@@ -5,6 +5,7 @@ Imports System.Net.Sockets
 Public Class Site
     Implements IDisposable
     Public ReadOnly BaseUrl As String
+    Public ReadOnly DatabaseFile As String
     Private ReadOnly RunDir As String = Path.Combine(Path.GetTempPath(), "site-tests-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Server As Process
 
@@ -26,6 +27,7 @@ Public Class Site
             Throw New InvalidOperationException("The site did not start: " & line)
         End If
         BaseUrl = "http://127.0.0.1:" & httpPort & "/Admin/"
+        DatabaseFile = Path.Combine(RunDir, "TravelSystem.db")
     End Sub
 
     Private Shared Function FreePort() As Integer
@@ -40,6 +42,34 @@ Public Class Site
     Public Function Client(Optional followRedirects As Boolean = True) As HttpClient
         Dim handler As New HttpClientHandler With {.CookieContainer = New CookieContainer(), .AllowAutoRedirect = followRedirects}
         Return New HttpClient(handler) With {.BaseAddress = New Uri(BaseUrl)}
+    End Function
+
+    ' A browser signed in as the administrator
+    Public Function SignedIn(Optional followRedirects As Boolean = True) As HttpClient
+        Dim browser As HttpClient = Client(followRedirects)
+        Dim answer As HttpResponseMessage = browser.PostAsync("login.aspx", Form("username", "admin", "password", "admin")).Result
+        Assert.Equal(If(followRedirects, HttpStatusCode.OK, HttpStatusCode.Found), answer.StatusCode)
+        Return browser
+    End Function
+
+    ' A posted form from name, value pairs
+    Public Shared Function Form(ParamArray nameValues As String()) As FormUrlEncodedContent
+        Dim fields As New List(Of KeyValuePair(Of String, String))
+        For i As Integer = 0 To nameValues.Length - 1 Step 2
+            fields.Add(New KeyValuePair(Of String, String)(nameValues(i), nameValues(i + 1)))
+        Next
+        Return New FormUrlEncodedContent(fields)
+    End Function
+
+    ' The first value of a query on the site's database, as text
+    Public Function Query(sql As String) As String
+        Using conn As New SqliteConnection("Data Source=" & DatabaseFile)
+            conn.Open()
+            Using cmd As SqliteCommand = conn.CreateCommand()
+                cmd.CommandText = sql
+                Return Convert.ToString(cmd.ExecuteScalar())
+            End Using
+        End Using
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,0 +1,255 @@
+' The table and field objects that the pages render and update rows through.
+Partial Public Class AspNetMaker9_Travel_System_Centralized
+
+    ' HTML attributes of a row, cell or input, written as ' name="value"'
+    Public Class cAttributes
+        Inherits Dictionary(Of String, String)
+
+        Public Sub New()
+            MyBase.New(StringComparer.OrdinalIgnoreCase)
+        End Sub
+
+        Public Function ToHtml(custom As String) As String
+            Dim html As New StringBuilder()
+            For Each attr As KeyValuePair(Of String, String) In Me
+                If attr.Value <> "" Then html.Append(" " & attr.Key & "=""" & ew_HtmlEncode(attr.Value) & """")
+            Next
+            If ew_NotEmpty(custom) Then html.Append(" " & custom.Trim())
+            Return html.ToString()
+        End Function
+    End Class
+
+    '
+    ' A table: its fields, the SQL of the rows asked for, the row events, and the writes.
+    '
+    Public Class cTable
+        Implements IDisposable
+        Public TableVar As String
+        Public TableName As String
+        Public TableCaption As String
+        Public UseTokenInUrl As Boolean = False
+        Public CurrentAction As String = ""
+        Public EventCancelled As Boolean
+        Public SendEmail As Boolean
+        Public RowType As Integer
+        Public CancelMessage As String = ""
+        Public CurrentFilter As String = ""
+        Public RowAttrs As New cAttributes()
+        Public Fields As New List(Of cField)
+        Protected Page As AspNetMakerPage
+        Protected KeyFieldNames As String()
+        Protected DefaultOrderBy As String = ""
+
+        Public Sub New(page As AspNetMakerPage, tableVar As String, tableName As String, tableCaption As String, ParamArray keyFieldNames As String())
+            Me.Page = page
+            Me.TableVar = tableVar
+            Me.TableName = tableName
+            Me.TableCaption = tableCaption
+            Me.KeyFieldNames = keyFieldNames
+        End Sub
+
+        Protected Function AddField(name As String, fldType As Integer, caption As String) As cField
+            Dim fld As New cField(TableVar, name, fldType, caption)
+            Fields.Add(fld)
+            Return fld
+        End Function
+
+        Private Function Field(name As String) As cField
+            Return Fields.Find(Function(f) f.FldName = name)
+        End Function
+
+        ' The filter of the current row's key; a key that is not a number matches nothing.
+        Public ReadOnly Property KeyFilter As String
+            Get
+                Dim parts As New List(Of String)
+                For Each name As String In KeyFieldNames
+                    Dim value As Object = Field(name).CurrentValue
+                    If Not IsNumeric(value) Then Return "0=1"
+                    parts.Add("[" & name & "] = " & ew_AdjustSql(value))
+                Next
+                Return String.Join(" AND ", parts)
+            End Get
+        End Property
+
+        ' The rows of the current filter
+        Public ReadOnly Property SQL As String
+            Get
+                Dim s As String = "SELECT * FROM [dbo].[" & TableName & "]"
+                If CurrentFilter <> "" Then s &= " WHERE " & CurrentFilter
+                If DefaultOrderBy <> "" Then s &= " ORDER BY " & DefaultOrderBy
+                Return s
+            End Get
+        End Property
+
+        ' Updates the current row (by its key) with the values of rnew
+        Public Function Update(rnew As OrderedDictionary) As Integer
+            Dim sets As New List(Of String), where As New List(Of String)
+            Dim values As New OrderedDictionary()
+            For Each entry As DictionaryEntry In rnew
+                sets.Add("[" & CStr(entry.Key) & "] = @" & CStr(entry.Key))
+                values("@" & CStr(entry.Key)) = entry.Value
+            Next
+            For Each name As String In KeyFieldNames
+                where.Add("[" & name & "] = @key_" & name)
+                values("@key_" & name) = Field(name).CurrentValue
+            Next
+            Return Page.Conn.Execute("UPDATE [dbo].[" & TableName & "] SET " & String.Join(", ", sets) & " WHERE " & String.Join(" AND ", where), values)
+        End Function
+
+        Public ReadOnly Property RowAttributes As String
+            Get
+                Return RowAttrs.ToHtml("")
+            End Get
+        End Property
+
+        ' The page to go back to: the one set for the table in this session, else its list page
+        Public Property ReturnUrl As String
+            Get
+                Dim url As String = Convert.ToString(ew_Session(EW_PROJECT_NAME & "_" & TableVar & "_return"))
+                Return If(url = "", TableVar & "list.aspx", url)
+            End Get
+            Set(value As String)
+                ew_Session(EW_PROJECT_NAME & "_" & TableVar & "_return") = value
+            End Set
+        End Property
+
+        Public Sub ResetAttrs()
+            RowAttrs.Clear()
+            For Each fld As cField In Fields
+                fld.CellAttrs.Clear() : fld.ViewAttrs.Clear() : fld.EditAttrs.Clear() : fld.LinkAttrs.Clear()
+            Next
+        End Sub
+
+        ' A field with a title shows it as the tooltip of its input.
+        Public Sub SetupFieldTitles()
+            For Each fld As cField In Fields
+                If fld.FldTitle <> "" Then fld.EditAttrs("title") = fld.FldTitle
+            Next
+        End Sub
+
+        ' Row events
+        Public Overridable Sub Row_Selecting(ByRef filter As String)
+        End Sub
+
+        Public Overridable Sub Row_Selected(row As OrderedDictionary)
+        End Sub
+
+        Public Overridable Sub Row_Rendering()
+        End Sub
+
+        Public Overridable Sub Row_Rendered()
+        End Sub
+
+        Public Overridable Function Row_Updating(rsold As OrderedDictionary, rsnew As OrderedDictionary) As Boolean
+            Return True
+        End Function
+
+        Public Overridable Sub Row_Updated(rsold As OrderedDictionary, rsnew As OrderedDictionary)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+    '
+    ' A field: its value as read, posted, shown and edited, and its HTML attributes.
+    '
+    Public Class cField
+        Public Const TypeInteger As Integer = 3, TypeBoolean As Integer = 11, TypeDate As Integer = 135, TypeString As Integer = 202
+        Public TblVar As String
+        Public FldName As String
+        Public FldType As Integer
+        Public FldCaption As String
+        Public FldTitle As String = ""
+        Public FldIsDetailKey As Boolean
+        Public [ReadOnly] As Boolean
+        Public Visible As Boolean = True
+        Public CurrentValue As Object
+        Public OldValue As Object
+        Public ViewValue As Object
+        Public EditValue As Object
+        Public HrefValue As String = ""
+        Public TooltipValue As String = ""
+        Public CustomMsg As String = ""
+        Public ViewCustomAttributes As String = ""
+        Public EditCustomAttributes As String = ""
+        Public LinkCustomAttributes As String = ""
+        Public CellAttrs As New cAttributes(), ViewAttrs As New cAttributes(), EditAttrs As New cAttributes(), LinkAttrs As New cAttributes()
+        Private m_DbValue As Object
+        Private m_FormValue As Object
+
+        Public Sub New(tblVar As String, fldName As String, fldType As Integer, caption As String)
+            Me.TblVar = tblVar
+            Me.FldName = fldName
+            Me.FldType = fldType
+            Me.FldCaption = caption
+        End Sub
+
+        ' Setting the value read, posted or asked for makes it the current value too.
+        Public Property DbValue As Object
+            Get
+                Return m_DbValue
+            End Get
+            Set(value As Object)
+                m_DbValue = value
+                CurrentValue = value
+            End Set
+        End Property
+
+        Public Property FormValue As Object
+            Get
+                Return m_FormValue
+            End Get
+            Set(value As Object)
+                m_FormValue = value
+                CurrentValue = value
+            End Set
+        End Property
+
+        Public WriteOnly Property QueryStringValue As Object
+            Set(value As Object)
+                CurrentValue = value
+            End Set
+        End Property
+
+        Public ReadOnly Property CellAttributes As String
+            Get
+                Return CellAttrs.ToHtml("")
+            End Get
+        End Property
+
+        Public ReadOnly Property ViewAttributes As String
+            Get
+                Return ViewAttrs.ToHtml(ViewCustomAttributes)
+            End Get
+        End Property
+
+        Public ReadOnly Property EditAttributes As String
+            Get
+                Return EditAttrs.ToHtml(EditCustomAttributes)
+            End Get
+        End Property
+
+        ' Puts the value into the row to write, as the field's type; an empty value is the default.
+        ' A read-only field is left out.
+        Public Sub SetDbValue(rs As OrderedDictionary, value As Object, defaultValue As Object, skip As Boolean)
+            If skip Then Return
+            Dim v As Object = defaultValue
+            If ew_NotEmpty(value) Then
+                Select Case FldType
+                    Case TypeInteger : If IsNumeric(value) Then v = Convert.ToInt32(value)
+                    Case TypeBoolean : v = ew_ConvertToBool(value)
+                    Case TypeDate : If IsDate(value) Then v = Convert.ToDateTime(value)
+                    Case Else : v = value
+                End Select
+            End If
+            m_DbValue = v
+            rs(FldName) = v
+        End Sub
+    End Class
+
+    Public Shared Function ew_ConvertToBool(value As Object) As Boolean
+        Dim s As String = Convert.ToString(value).Trim()
+        Return s = "1" OrElse s.Equals("true", StringComparison.OrdinalIgnoreCase) OrElse s.Equals("y", StringComparison.OrdinalIgnoreCase)
+    End Function
+End Class
