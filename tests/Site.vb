@@ -6,15 +6,16 @@ Public Class Site
     Implements IDisposable
     Public ReadOnly BaseUrl As String
     Public ReadOnly DatabaseFile As String
+    Public ReadOnly Root As String
     Private ReadOnly RunDir As String = Path.Combine(Path.GetTempPath(), "site-tests-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Server As Process
 
     Public Sub New()
-        Dim root As String = AppContext.BaseDirectory
-        While Not File.Exists(Path.Combine(root, "start.sh"))
-            root = Path.GetDirectoryName(root.TrimEnd("/"c))
+        Root = AppContext.BaseDirectory
+        While Not File.Exists(Path.Combine(Root, "start.sh"))
+            Root = Path.GetDirectoryName(Root.TrimEnd("/"c))
         End While
-        Dim info As New ProcessStartInfo(Path.Combine(root, "start.sh")) With {.RedirectStandardOutput = True, .UseShellExecute = False}
+        Dim info As New ProcessStartInfo(Path.Combine(Root, "start.sh")) With {.RedirectStandardOutput = True, .UseShellExecute = False}
         Dim httpPort As Integer = FreePort()
         info.Environment("HTTP_PORT") = httpPort.ToString()
         info.Environment("FASTCGI_PORT") = FreePort().ToString()
@@ -59,6 +60,16 @@ Public Class Site
             fields.Add(New KeyValuePair(Of String, String)(nameValues(i), nameValues(i + 1)))
         Next
         Return New FormUrlEncodedContent(fields)
+    End Function
+
+    ' A posted multipart form from name, value pairs, with one file unless its name is empty
+    Public Shared Function MultipartForm(fileField As String, fileName As String, fileContent As Byte(), ParamArray nameValues As String()) As MultipartFormDataContent
+        Dim content As New MultipartFormDataContent()
+        For i As Integer = 0 To nameValues.Length - 1 Step 2
+            content.Add(New StringContent(nameValues(i + 1)), nameValues(i))
+        Next
+        If fileName <> "" Then content.Add(New ByteArrayContent(fileContent), fileField, fileName)
+        Return content
     End Function
 
     ' The first value of a query on the site's database, as text

@@ -1,8 +1,7 @@
-<%@ Page ValidateRequest="false" Language="vb" CodePage="65001" MasterPageFile="masterpage.master" CodeFile="SiteManagementedit.aspx.vb" Inherits="SiteManagementedit" %>
+<%@ Page ValidateRequest="false" Language="vb" CodePage="65001" MasterPageFile="masterpage.master" CodeBehind="SiteManagementedit.aspx.vb" Inherits="SiteManagementedit" %>
 <%@ Import Namespace="AspNetMaker9_Travel_System_Centralized" %>
 <asp:content id="Content" contentplaceholderid="Content" runat="server">
 <script type="text/javascript">
-<!--
 var SiteManagement_edit = new ew_Form("SiteManagement_edit");
 
 // Validate form
@@ -63,13 +62,12 @@ SiteManagement_edit.ValidateRequired = true; // uses JavaScript validation
 <% Else %>
 SiteManagement_edit.ValidateRequired = false; // no JavaScript validation
 <% End If %>
-//-->
 </script>
 <p class="ewTitle"><% =Language.Phrase("Edit")%>&nbsp;<% =Language.Phrase("TblTypeTABLE")%><% =SiteManagement.TableCaption%></p>
 <p class="aspnetmaker"><a href="<% =SiteManagement.ReturnUrl %>"><% =Language.Phrase("GoBack")%></a></p>
 <% SiteManagement_edit.ShowPageHeader() %>
 <% SiteManagement_edit.ShowMessage() %>
-<form name="SiteManagement_edit" id="SiteManagement_edit" action="SiteManagementedit.aspx" method="post" enctype="multipart/form-data" onsubmit="return SiteManagement_edit.Validate(this);">
+<form name="fSiteManagementedit" id="fSiteManagementedit" action="SiteManagementedit.aspx" method="post" enctype="multipart/form-data" onsubmit="return SiteManagement_edit.Validate(this);">
 <p>
 <table id="tbl_SiteManagementedit" class="tblspc">
 	<tr><td class="headerRow" style="text-align: left">
@@ -97,13 +95,11 @@ SiteManagement_edit.ValidateRequired = false; // no JavaScript validation
 		<td<%= SiteManagement.DescriptionAR.CellAttributes %>><span id="el_DescriptionAR">
 <textarea name="x_DescriptionAR" id="x_DescriptionAR" cols="35" rows="4"<%= SiteManagement.DescriptionAR.EditAttributes %>><% =SiteManagement.DescriptionAR.EditValue %></textarea>
 <script type="text/javascript">
-<!--
 <% If SiteManagement.DescriptionAR.ReadOnly Then %>
 new ew_ReadOnlyTextArea('x_DescriptionAR', 35*_width_multiplier, 4*_height_multiplier);
 <% Else %>
 new ew_TextArea('x_DescriptionAR', 35*_width_multiplier, 4*_height_multiplier);
 <% End If %>
--->
 </script>
 </span><% =SiteManagement.DescriptionAR.CustomMsg %></td>
 	</tr>
@@ -114,13 +110,11 @@ new ew_TextArea('x_DescriptionAR', 35*_width_multiplier, 4*_height_multiplier);
 		<td<%= SiteManagement.DescriptionEN.CellAttributes %>><span id="el_DescriptionEN">
 <textarea name="x_DescriptionEN" id="x_DescriptionEN" cols="35" rows="4"<%= SiteManagement.DescriptionEN.EditAttributes %>><% =SiteManagement.DescriptionEN.EditValue %></textarea>
 <script type="text/javascript">
-<!--
 <% If SiteManagement.DescriptionEN.ReadOnly Then %>
 new ew_ReadOnlyTextArea('x_DescriptionEN', 35*_width_multiplier, 4*_height_multiplier);
 <% Else %>
 new ew_TextArea('x_DescriptionEN', 35*_width_multiplier, 4*_height_multiplier);
 <% End If %>
--->
 </script>
 </span><% =SiteManagement.DescriptionEN.CustomMsg %></td>
 	</tr>
@@ -271,6 +265,7 @@ new ew_TextArea('x_DescriptionEN', 35*_width_multiplier, 4*_height_multiplier);
 </table>
 </div>
 </td></tr></table>
+<input type="hidden" name="a_edit" id="a_edit" value="U" />
 <input type="hidden" name="x_ID" id="x_ID" value="<%= ew_HtmlEncode(SiteManagement.ID.CurrentValue) %>" />
 <p />
 <input type="submit" name="btnAction" id="btnAction" value="<% = ew_BtnCaption(Language.Phrase("EditBtn")) %>" />

@@ -21,7 +21,32 @@ function ew_Page(name) {
 	};
 }
 
-// Whether an input, a list or a group of checkboxes or radio buttons holds a value
+// A form object; each page adds its Validate
+function ew_Form(name) {
+	this.Name = name;
+	this.ValidateRequired = true;
+	this.Form = null;
+	this.Form_CustomValidate = function(fobj) {
+		return true;
+	};
+}
+
+// Text areas stay plain text areas; the sizes are in columns and rows times these
+var _width_multiplier = 1, _height_multiplier = 1;
+function ew_TextArea(id, width, height) {
+}
+function ew_ReadOnlyTextArea(id, width, height) {
+	var elm = document.getElementById(id);
+	if (elm) elm.readOnly = true;
+}
+
+// An empty value, or a whole number
+function ew_CheckInteger(value) {
+	return value.replace(/^\s+|\s+$/g, "") == "" || /^\s*[+-]?\d+\s*$/.test(value);
+}
+
+// Whether an input, a list or a group of checkboxes or radio buttons holds a value; a file
+// input whose stored file is kept ("a_" choice 1) holds one
 function ew_HasValue(elm) {
 	if (elm.length !== undefined && !elm.options && !elm.type) { // a group of inputs of one name
 		for (var i = 0; i < elm.length; i++)
@@ -30,6 +55,10 @@ function ew_HasValue(elm) {
 	}
 	if (elm.type == "checkbox" || elm.type == "radio")
 		return elm.checked;
+	if (elm.type == "file" && elm.value == "") {
+		var choice = elm.form.elements[elm.name.replace(/^x/, "a")];
+		return !!(choice && choice.length && choice[0].checked && choice[0].value == "1");
+	}
 	return elm.value.replace(/^\s+|\s+$/g, "") != "";
 }
 

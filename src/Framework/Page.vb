@@ -20,6 +20,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     ' Table objects, shared by the page and its page objects
     Public zLanguage As czLanguage
     Public Users As cUsers
+    Public SiteManagement As cSiteManagement
 
     ' The current page object, table and form error: one of each per request.
     Public Shared Property CurrentPage As AspNetMakerPage

@@ -28,6 +28,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public TableName As String
         Public TableCaption As String
         Public UseTokenInUrl As Boolean = False
+        Public Export As String = ""
         Public CurrentAction As String = ""
         Public EventCancelled As Boolean
         Public SendEmail As Boolean
@@ -51,6 +52,14 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Protected Function AddField(name As String, fldType As Integer, caption As String) As cField
             Dim fld As New cField(TableVar, name, fldType, caption)
             Fields.Add(fld)
+            Return fld
+        End Function
+
+        ' A field that holds the name of a file uploaded into the folder uploadPath
+        Protected Function AddUploadField(name As String, caption As String, uploadPath As String) As cField
+            Dim fld As cField = AddField(name, cField.TypeString, caption)
+            fld.Upload = New cUpload(TableVar, name)
+            fld.UploadPath = uploadPath
             Return fld
         End Function
 
@@ -171,6 +180,9 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public HrefValue As String = ""
         Public TooltipValue As String = ""
         Public CustomMsg As String = ""
+        Public FldErrMsg As String = ""
+        Public Upload As cUpload
+        Public UploadPath As String = ""
         Public ViewCustomAttributes As String = ""
         Public EditCustomAttributes As String = ""
         Public LinkCustomAttributes As String = ""
@@ -183,6 +195,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Me.FldName = fldName
             Me.FldType = fldType
             Me.FldCaption = caption
+            If fldType = TypeInteger Then FldErrMsg = "Incorrect integer - " & caption
         End Sub
 
         ' Setting the value read, posted or asked for makes it the current value too.
@@ -227,6 +240,15 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public ReadOnly Property EditAttributes As String
             Get
                 Return EditAttrs.ToHtml(EditCustomAttributes)
+            End Get
+        End Property
+
+        ' The link of the value shown: its address and attributes
+        Public ReadOnly Property LinkAttributes As String
+            Get
+                Dim html As String = LinkAttrs.ToHtml(LinkCustomAttributes)
+                If ew_NotEmpty(HrefValue) Then html = " href=""" & ew_HtmlEncode(HrefValue) & """" & html
+                Return html
             End Get
         End Property
 
