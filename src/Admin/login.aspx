@@ -2,7 +2,7 @@
 <%@ Import Namespace="AspNetMaker9_Travel_System_Centralized" %>
 <asp:Content ContentPlaceHolderID="Content" Runat="Server">
 <p class="aspnetmaker ewTitle"><%= Language.Phrase("Login") %></p>
-<% If login_page.FailureMessage <> "" Then %><p class="ewErrorMessage"><%= login_page.FailureMessage %></p><% End If %>
+<% login_page.ShowMessage() %>
 <form name="flogin" id="flogin" action="login.aspx" method="post">
 <table class="ewTable">
 	<tr><td class="ewTableHeader"><%= Language.Phrase("UserName") %></td><td><input type="text" name="username" id="username" value="<%= ew_HtmlEncode(login_page.Username) %>" /></td></tr>

@@ -20,7 +20,6 @@ Partial Public Class login
         Inherits AspNetMakerPage
         Implements System.IDisposable
         Public Username As String = ""
-        Public FailureMessage As String = ""
 
         Public Sub New(ByRef APage As AspNetMaker9_Travel_System_Centralized)
             m_ParentPage = APage

@@ -20,12 +20,19 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Conn.Open()
         End Sub
 
-        Private Function Command(sql As String) As SqlCommand
-            Return New SqlCommand(sql, Conn, Trans)
+        ' A command with its parameters, in the current transaction
+        Private Function Command(sql As String, Optional parameters As OrderedDictionary = Nothing) As SqlCommand
+            Dim cmd As New SqlCommand(sql, Conn, Trans)
+            If parameters IsNot Nothing Then
+                For Each p As DictionaryEntry In parameters
+                    cmd.Parameters.AddWithValue(CStr(p.Key), If(p.Value, DBNull.Value))
+                Next
+            End If
+            Return cmd
         End Function
 
-        Public Function GetDataReader(sql As String) As SqlDataReader
-            Return Command(sql).ExecuteReader()
+        Public Function GetDataReader(sql As String, Optional parameters As OrderedDictionary = Nothing) As SqlDataReader
+            Return Command(sql, parameters).ExecuteReader()
         End Function
 
         ' A reader for a lookup; the one before it is closed first.
@@ -50,9 +57,9 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         End Function
 
         ' All rows of a query
-        Public Function GetRows(sql As String) As ArrayList
+        Public Function GetRows(sql As String, Optional parameters As OrderedDictionary = Nothing) As ArrayList
             Dim rows As New ArrayList()
-            Using dr As SqlDataReader = GetDataReader(sql)
+            Using dr As SqlDataReader = GetDataReader(sql, parameters)
                 While dr.Read()
                     rows.Add(GetRow(dr))
                 End While
@@ -62,18 +69,13 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         ' Runs a statement with its parameters; returns the rows it changed.
         Public Function Execute(sql As String, Optional parameters As OrderedDictionary = Nothing) As Integer
-            Using cmd As SqlCommand = Command(sql)
-                If parameters IsNot Nothing Then
-                    For Each p As DictionaryEntry In parameters
-                        cmd.Parameters.AddWithValue(CStr(p.Key), If(p.Value, DBNull.Value))
-                    Next
-                End If
+            Using cmd As SqlCommand = Command(sql, parameters)
                 Return cmd.ExecuteNonQuery()
             End Using
         End Function
 
-        Public Function ExecuteScalar(sql As String) As Object
-            Using cmd As SqlCommand = Command(sql)
+        Public Function ExecuteScalar(sql As String, Optional parameters As OrderedDictionary = Nothing) As Object
+            Using cmd As SqlCommand = Command(sql, parameters)
                 Return cmd.ExecuteScalar()
             End Using
         End Function

@@ -21,6 +21,8 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     Public zLanguage As czLanguage
     Public Users As cUsers
     Public SiteManagement As cSiteManagement
+    Public Company_About As cCompany_About
+    Public FlightCompany As cFlightCompany
 
     ' The current page object, table and form error: one of each per request.
     Public Shared Property CurrentPage As AspNetMakerPage
@@ -137,6 +139,62 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
                 m_ParentPage.ObjForm = value
             End Set
         End Property
+
+        ' The messages kept in session until a page shows them: setting one appends to it
+        Public Property Message As String
+            Get
+                Return Convert.ToString(ew_Session(EW_PROJECT_NAME & "_Message"))
+            End Get
+            Set(value As String)
+                AddSessionMessage("_Message", value)
+            End Set
+        End Property
+
+        Public Property FailureMessage As String
+            Get
+                Return Convert.ToString(ew_Session(EW_PROJECT_NAME & "_Failure_Message"))
+            End Get
+            Set(value As String)
+                AddSessionMessage("_Failure_Message", value)
+            End Set
+        End Property
+
+        Public Property SuccessMessage As String
+            Get
+                Return Convert.ToString(ew_Session(EW_PROJECT_NAME & "_Success_Message"))
+            End Get
+            Set(value As String)
+                AddSessionMessage("_Success_Message", value)
+            End Set
+        End Property
+
+        Private Sub AddSessionMessage(key As String, value As String)
+            Dim msg As String = Convert.ToString(ew_Session(EW_PROJECT_NAME & key))
+            ew_AddMessage(msg, value)
+            ew_Session(EW_PROJECT_NAME & key) = msg
+        End Sub
+
+        ' Writes each message once, then clears it
+        Public Sub ShowMessage()
+            For Each kind As String() In {New String() {"_Message", "ewMessage"}, New String() {"_Success_Message", "ewSuccessMessage"}, New String() {"_Failure_Message", "ewErrorMessage"}}
+                Dim msg As String = Convert.ToString(ew_Session(EW_PROJECT_NAME & kind(0)))
+                If ew_NotEmpty(msg) Then
+                    ew_Write("<p class=""" & kind(1) & """>" & msg & "</p>")
+                    ew_Session(EW_PROJECT_NAME & kind(0)) = ""
+                End If
+            Next
+        End Sub
+
+        Public PageHeader As String = ""
+        Public PageFooter As String = ""
+
+        Public Sub ShowPageHeader()
+            If ew_NotEmpty(PageHeader) Then ew_Write("<p class=""aspnetmaker"">" & PageHeader & "</p>")
+        End Sub
+
+        Public Sub ShowPageFooter()
+            If ew_NotEmpty(PageFooter) Then ew_Write("<p class=""aspnetmaker"">" & PageFooter & "</p>")
+        End Sub
     End Class
 
     '

@@ -29,6 +29,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public TableCaption As String
         Public UseTokenInUrl As Boolean = False
         Public Export As String = ""
+        Public TableCustomInnerHtml As String = ""
         Public CurrentAction As String = ""
         Public EventCancelled As Boolean
         Public SendEmail As Boolean
@@ -105,6 +106,16 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Return Page.Conn.Execute("UPDATE [dbo].[" & TableName & "] SET " & String.Join(", ", sets) & " WHERE " & String.Join(" AND ", where), values)
         End Function
 
+        ' Deletes the row by its key
+        Public Function Delete(row As OrderedDictionary) As Integer
+            Dim where As New List(Of String), values As New OrderedDictionary()
+            For Each name As String In KeyFieldNames
+                where.Add("[" & name & "] = @" & name)
+                values("@" & name) = row(name)
+            Next
+            Return Page.Conn.Execute("DELETE FROM [dbo].[" & TableName & "] WHERE " & String.Join(" AND ", where), values)
+        End Function
+
         Public ReadOnly Property RowAttributes As String
             Get
                 Return RowAttrs.ToHtml("")
@@ -155,6 +166,10 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         Public Overridable Sub Row_Updated(rsold As OrderedDictionary, rsnew As OrderedDictionary)
         End Sub
+
+        Public Overridable Function Row_Deleting(rs As OrderedDictionary) As Boolean
+            Return True
+        End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
@@ -223,6 +238,13 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Set(value As Object)
                 CurrentValue = value
             End Set
+        End Property
+
+        ' The value shown in a list; an empty one keeps its cell
+        Public ReadOnly Property ListViewValue As Object
+            Get
+                Return If(ew_Empty(ViewValue), "&nbsp;", ViewValue)
+            End Get
         End Property
 
         Public ReadOnly Property CellAttributes As String
