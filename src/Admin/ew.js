@@ -69,3 +69,22 @@ function ew_OnError(page, elm, msg) {
 	if (input && input.focus) input.focus();
 	return false;
 }
+
+// Sorts a list: goes to the address that sorts it by the column clicked
+function ew_Sort(e, url, type) {
+	window.location = url;
+}
+
+// Highlights a list row under the pointer; a click selects it
+function ew_MouseOver(e, row) {
+	row.className += " ewTableHighlightRow";
+}
+function ew_MouseOut(e, row) {
+	row.className = row.className.replace(/ ?ewTableHighlightRow/g, "");
+}
+function ew_Click(e, row) {
+	if (/ewTableSelectRow/.test(row.className))
+		row.className = row.className.replace(/ ?ewTableSelectRow/g, "");
+	else
+		row.className += " ewTableSelectRow";
+}

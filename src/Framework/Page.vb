@@ -23,6 +23,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     Public SiteManagement As cSiteManagement
     Public Company_About As cCompany_About
     Public FlightCompany As cFlightCompany
+    Public UserType As cUserType
 
     ' The current page object, table and form error: one of each per request.
     Public Shared Property CurrentPage As AspNetMakerPage
@@ -212,7 +213,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
     ' Query string value
     Public Shared Function ew_Get(name As String) As String
-        Return Convert.ToString(HttpContext.Current.Request.QueryString(name))
+        Return If(HttpContext.Current.Request.QueryString(name), "")
     End Function
 
     Public Shared Sub ew_Write(value As Object)

@@ -30,6 +30,10 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public UseTokenInUrl As Boolean = False
         Public Export As String = ""
         Public TableCustomInnerHtml As String = ""
+        Public ExportAll As Boolean = True
+        Public AllowAddDeleteRow As Boolean = False
+        Public GridAddRowCount As Integer = 0
+        Public CssClass As String = ""
         Public CurrentAction As String = ""
         Public EventCancelled As Boolean
         Public SendEmail As Boolean
@@ -104,6 +108,23 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
                 values("@key_" & name) = Field(name).CurrentValue
             Next
             Return Page.Conn.Execute("UPDATE [dbo].[" & TableName & "] SET " & String.Join(", ", sets) & " WHERE " & String.Join(" AND ", where), values)
+        End Function
+
+        ' The address that sorts the list by the field: ascending first, then the other way
+        Public Function SortUrl(fld As cField) As String
+            Return ew_CurrentPage() & "?order=" & ew_UrlEncode(fld.FldName) & "&ordertype=" & If(fld.Sort = "ASC", "DESC", "ASC")
+        End Function
+
+        ' Sorts by the field of ?order=, in the ?ordertype= direction, else the other way than
+        ' before; the order is kept in session
+        Public Function SetUpSortOrder() As String
+            Dim order As String = ew_Get("order"), orderType As String = ew_Get("ordertype").ToUpperInvariant()
+            Dim orderBy As String = ""
+            For Each fld As cField In Fields
+                If order <> "" Then fld.Sort = If(fld.FldName <> order, "", If(orderType = "ASC" OrElse orderType = "DESC", orderType, If(fld.Sort = "ASC", "DESC", "ASC")))
+                If fld.Sort <> "" Then orderBy = "[" & fld.FldName & "] " & fld.Sort
+            Next
+            Return orderBy
         End Function
 
         ' Deletes the row by its key
@@ -237,6 +258,16 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public WriteOnly Property QueryStringValue As Object
             Set(value As Object)
                 CurrentValue = value
+            End Set
+        End Property
+
+        ' The field's sort order in its list: "ASC", "DESC" or ""
+        Public Property Sort As String
+            Get
+                Return Convert.ToString(ew_Session(EW_PROJECT_NAME & "_" & TblVar & "_Sort_" & FldName))
+            End Get
+            Set(value As String)
+                ew_Session(EW_PROJECT_NAME & "_" & TblVar & "_Sort_" & FldName) = value
             End Set
         End Property
 

@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeFile="UserTypelist.aspx.vb" Inherits="UserTypelist" MasterPageFile="masterpage.master" CodePage="65001" %>
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="UserTypelist.aspx.vb" Inherits="UserTypelist" MasterPageFile="masterpage.master" CodePage="65001" %>
 <asp:Content ID="Content" ContentPlaceHolderID="Content" runat="server">
 	<% If EW_EMPTY(UserType.Export) Then %> 
 	<script language="JavaScript" type="text/javascript">
