@@ -69,24 +69,12 @@ Partial Public Class UserTypelist
             End Get
         End Property
 
+        ' Any signed-in user opens the list; without list permission it shows no rows
         Public Sub Page_Init()
-            Security = New cAdvancedSecurity(Me)
-            If Not Security.IsLoggedIn() Then Security.AutoLogin()
-            If Not Security.IsLoggedIn() Then
-                Security.SaveLastUrl()
-                Page_Terminate("login.aspx")
-            End If
-            Security.TablePermission_Loading()
-            Security.LoadCurrentUserLevel(TableName)
-            Security.TablePermission_Loaded()
-            Security.UserID_Loading()
-            If Security.IsLoggedIn() Then Security.LoadUserID()
-            Security.UserID_Loaded()
-            ObjForm = New cFormObj()
+            InitSecurity(Nothing, "")
             UserType.Export = ew_Get("export")
             ListOptions.Add("edit")
             ListOptions.Add("delete")
-            ParentPage.Page_Loading()
         End Sub
 
         ' The page size (?RecPerPage=, kept in session) and the sort order
@@ -149,15 +137,6 @@ Partial Public Class UserTypelist
             ListOptions.SetBody("delete", If(Security.CanDelete, "<a href=""UserTypedelete.aspx?UserTypeID=" & key & """>" & Language.Phrase("DeleteLink") & "</a>", ""))
         End Sub
 
-        Public Sub Page_Terminate(url As String)
-            ParentPage.Page_Unloaded()
-            Conn.Dispose()
-            UserType.Dispose()
-            If ew_NotEmpty(url) Then
-                HttpContext.Current.Response.Clear()
-                HttpContext.Current.Response.Redirect(url)
-            End If
-        End Sub
 
         Public Sub Dispose() Implements System.IDisposable.Dispose
             Page_Terminate("")

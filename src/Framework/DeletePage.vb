@@ -27,24 +27,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         End Sub
 
         Public Sub Page_Init()
-            Security = New cAdvancedSecurity(Me)
-            If Not Security.IsLoggedIn() Then Security.AutoLogin()
-            If Not Security.IsLoggedIn() Then
-                Security.SaveLastUrl()
-                Page_Terminate("login.aspx")
-            End If
-            Security.TablePermission_Loading()
-            Security.LoadCurrentUserLevel(TableName)
-            Security.TablePermission_Loaded()
-            If Not Security.CanDelete Then
-                Security.SaveLastUrl()
-                Page_Terminate(ListPage)
-            End If
-            Security.UserID_Loading()
-            If Security.IsLoggedIn() Then Security.LoadUserID()
-            Security.UserID_Loaded()
-            ObjForm = New cFormObj()
-            ParentPage.Page_Loading()
+            InitSecurity(Function() Security.CanDelete, ListPage)
         End Sub
 
         Public Sub Page_Main()
@@ -125,15 +108,6 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Return True
         End Function
 
-        Public Sub Page_Terminate(url As String)
-            ParentPage.Page_Unloaded()
-            Conn.Dispose()
-            m_Table.Dispose()
-            If ew_NotEmpty(url) Then
-                HttpContext.Current.Response.Clear()
-                HttpContext.Current.Response.Redirect(url)
-            End If
-        End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Page_Terminate("")

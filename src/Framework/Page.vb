@@ -17,6 +17,12 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     Public Conn As cConnection
     Public ObjForm As cFormObj
 
+    ' Working values of the views that list a field's options
+    Public selwrk As String
+    Public emptywrk As Boolean
+    Public alwrk As ArrayList
+    Public odwrk As OrderedDictionary
+
     ' Table objects, shared by the page and its page objects
     Public zLanguage As czLanguage
     Public Users As cUsers
@@ -24,6 +30,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     Public Company_About As cCompany_About
     Public FlightCompany As cFlightCompany
     Public UserType As cUserType
+    Public HomeSection As cHomeSection
 
     ' The current page object, table and form error: one of each per request.
     Public Shared Property CurrentPage As AspNetMakerPage
@@ -188,6 +195,40 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         Public PageHeader As String = ""
         Public PageFooter As String = ""
+
+        ' Sends a visitor who isn't signed in to the login page, loads the user's permissions on
+        ' the table, and sends a user who may not do the page's job to noPermissionUrl
+        Protected Sub InitSecurity(mayDoJob As Func(Of Boolean), noPermissionUrl As String)
+            Security = New cAdvancedSecurity(Me)
+            If Not Security.IsLoggedIn() Then Security.AutoLogin()
+            If Not Security.IsLoggedIn() Then
+                Security.SaveLastUrl()
+                Page_Terminate("login.aspx")
+            End If
+            Security.TablePermission_Loading()
+            Security.LoadCurrentUserLevel(TableName)
+            Security.TablePermission_Loaded()
+            If mayDoJob IsNot Nothing AndAlso Not mayDoJob() Then
+                Security.SaveLastUrl()
+                Page_Terminate(noPermissionUrl)
+            End If
+            Security.UserID_Loading()
+            If Security.IsLoggedIn() Then Security.LoadUserID()
+            Security.UserID_Loaded()
+            ObjForm = New cFormObj()
+            ParentPage.Page_Loading()
+        End Sub
+
+        ' Closes the connection and the table, then goes to the URL, if any
+        Public Sub Page_Terminate(url As String)
+            ParentPage.Page_Unloaded()
+            Conn.Dispose()
+            m_Table.Dispose()
+            If ew_NotEmpty(url) Then
+                HttpContext.Current.Response.Clear()
+                HttpContext.Current.Response.Redirect(url)
+            End If
+        End Sub
 
         Public Sub ShowPageHeader()
             If ew_NotEmpty(PageHeader) Then ew_Write("<p class=""aspnetmaker"">" & PageHeader & "</p>")

@@ -127,6 +127,16 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Return orderBy
         End Function
 
+        ' Inserts a row of the values of rsnew
+        Public Function Insert(rsnew As OrderedDictionary) As Integer
+            Dim names As New List(Of String), values As New OrderedDictionary()
+            For Each entry As DictionaryEntry In rsnew
+                names.Add(CStr(entry.Key))
+                values("@" & CStr(entry.Key)) = entry.Value
+            Next
+            Return Page.Conn.Execute("INSERT INTO [dbo].[" & TableName & "] ([" & String.Join("], [", names) & "]) VALUES (@" & String.Join(", @", names) & ")", values)
+        End Function
+
         ' Deletes the row by its key
         Public Function Delete(row As OrderedDictionary) As Integer
             Dim where As New List(Of String), values As New OrderedDictionary()
@@ -186,6 +196,13 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         End Function
 
         Public Overridable Sub Row_Updated(rsold As OrderedDictionary, rsnew As OrderedDictionary)
+        End Sub
+
+        Public Overridable Function Row_Inserting(rsold As OrderedDictionary, rsnew As OrderedDictionary) As Boolean
+            Return True
+        End Function
+
+        Public Overridable Sub Row_Inserted(rsold As OrderedDictionary, rsnew As OrderedDictionary)
         End Sub
 
         Public Overridable Function Row_Deleting(rs As OrderedDictionary) As Boolean
