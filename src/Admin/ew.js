@@ -88,3 +88,32 @@ function ew_Click(e, row) {
 	else
 		row.className += " ewTableSelectRow";
 }
+
+// Fills the list id with the options that follow the value chosen in the list parentId: the
+// server runs the list's own SQL (s_id) with that value. The value chosen before stays chosen
+// when it is still an option; a changed list updates the lists that follow it.
+function ew_UpdateOpt(id, parentId, changed) {
+	var form = document.getElementById(id).form;
+	var elm = form.elements[id], parent = form.elements[parentId];
+	var selected = elm.value, values = [];
+	for (var i = 0; i < parent.options.length; i++)
+		if (parent.options[i].selected && parent.options[i].value != "") values.push(parent.options[i].value);
+	var request = new XMLHttpRequest();
+	request.open("POST", "ewlookup.aspx");
+	request.setRequestHeader("Content-Type", "application/x-www-form-urlencoded");
+	request.onload = function() {
+		var rows = JSON.parse(request.responseText);
+		elm.options.length = 1; // "Please select"
+		for (var i = 0; i < rows.length; i++)
+			elm.options[elm.options.length] = new Option(rows[i][1], rows[i][0], false, rows[i][0] == selected);
+		if (changed && elm.onchange) elm.onchange();
+	};
+	request.send("s=" + encodeURIComponent(form.elements["s_" + id].value) + "&f=" + encodeURIComponent(values.join(",")) +
+		"&lft=" + encodeURIComponent(form.elements["lft_" + id].value));
+}
+
+// Fills each [list, list it follows, changed] at the start
+function ew_UpdateOpts(lists) {
+	for (var i = 0; i < lists.length; i++)
+		ew_UpdateOpt(lists[i][0], lists[i][1], lists[i][2]);
+}

@@ -20,8 +20,10 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Conn.Open()
         End Sub
 
-        ' A command with its parameters, in the current transaction
+        ' A command with its parameters, in the current transaction; the connection runs one
+        ' reader at a time, so a lookup's reader still open is closed first
         Private Function Command(sql As String, Optional parameters As OrderedDictionary = Nothing) As SqlCommand
+            CloseTempDataReader()
             Dim cmd As New SqlCommand(sql, Conn, Trans)
             If parameters IsNot Nothing Then
                 For Each p As DictionaryEntry In parameters
@@ -47,8 +49,9 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             TempDataReader = Nothing
         End Sub
 
-        ' The current row of a reader, by column name
+        ' The current row of a reader, by column name; no reader, no row
         Public Function GetRow(dr As SqlDataReader) As OrderedDictionary
+            If dr Is Nothing OrElse dr.IsClosed Then Return Nothing
             Dim row As New OrderedDictionary()
             For i As Integer = 0 To dr.FieldCount - 1
                 row(dr.GetName(i)) = dr.GetValue(i)

@@ -22,6 +22,8 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     Public emptywrk As Boolean
     Public alwrk As ArrayList
     Public odwrk As OrderedDictionary
+    Public sSqlWrk As String
+    Public sWhereWrk As String
 
     ' Table objects, shared by the page and its page objects
     Public zLanguage As czLanguage
@@ -31,6 +33,9 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     Public FlightCompany As cFlightCompany
     Public UserType As cUserType
     Public HomeSection As cHomeSection
+    Public Company As cCompany
+    Public CompanyDictionary As cCompanyDictionary
+    Public CompanyDictionary_grid As cCompanyDictionary_grid
 
     ' The current page object, table and form error: one of each per request.
     Public Shared Property CurrentPage As AspNetMakerPage
@@ -320,6 +325,15 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     ' A value placed in SQL between single quotes, or as a number
     Public Shared Function ew_AdjustSql(value As Object) As String
         Return Convert.ToString(value).Trim().Replace("'", "''")
+    End Function
+
+    Public Shared Function ew_IsArrayList(value As Object) As Boolean
+        Return TypeOf value Is ArrayList
+    End Function
+
+    ' What stands between two options of a value shown
+    Public Shared Function ew_ViewOptionSeparator(index As Integer) As String
+        Return ", "
     End Function
 
     Public Shared Function ew_BtnCaption(caption As String) As String

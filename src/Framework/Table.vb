@@ -34,6 +34,9 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public AllowAddDeleteRow As Boolean = False
         Public GridAddRowCount As Integer = 0
         Public CssClass As String = ""
+        Public CurrentMode As String = ""
+        Public StartRecordNumber As Integer = 1
+        Public DetailAdd As Boolean = True
         Public CurrentAction As String = ""
         Public EventCancelled As Boolean
         Public SendEmail As Boolean
@@ -150,6 +153,71 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public ReadOnly Property RowAttributes As String
             Get
                 Return RowAttrs.ToHtml("")
+            End Get
+        End Property
+
+        ' Values kept for the table in this session
+        Private Property SessionValue(name As String) As Object
+            Get
+                Return ew_Session(EW_PROJECT_NAME & "_" & TableVar & "_" & name)
+            End Get
+            Set(value As Object)
+                ew_Session(EW_PROJECT_NAME & "_" & TableVar & "_" & name) = value
+            End Set
+        End Property
+
+        ' The key of the row a page works on across its requests (the row an add page copies)
+        Public Sub SetKey(name As String, value As Object)
+            SessionValue("Key_" & name) = value
+        End Sub
+
+        Public Function GetKey(name As String) As Object
+            Return SessionValue("Key_" & name)
+        End Function
+
+        ' The detail table shown with a master row, and the master of a detail table
+        Public Property CurrentDetailTable As String
+            Get
+                Return Convert.ToString(SessionValue("DetailTable"))
+            End Get
+            Set(value As String)
+                SessionValue("DetailTable") = value
+            End Set
+        End Property
+
+        Public Property CurrentMasterTable As String
+            Get
+                Return Convert.ToString(SessionValue("MasterTable"))
+            End Get
+            Set(value As String)
+                SessionValue("MasterTable") = value
+            End Set
+        End Property
+
+        ' The query of a detail grid page: its mode and master
+        Public ReadOnly Property DetailParms As String
+            Get
+                Return "mode=" & ew_UrlEncode(CurrentMode) & "&showmaster=" & ew_UrlEncode(CurrentMasterTable)
+            End Get
+        End Property
+
+        ' The current row's key as a query string
+        Private ReadOnly Property KeyUrl As String
+            Get
+                Return String.Join("&", KeyFieldNames.Select(Function(name) name & "=" & ew_UrlEncode(Field(name).CurrentValue)))
+            End Get
+        End Property
+
+        ' The view page of the current row, with its detail rows or alone
+        Public ReadOnly Property DetailUrl As String
+            Get
+                Return ViewUrl & "&showdetail=" & ew_UrlEncode(CurrentDetailTable)
+            End Get
+        End Property
+
+        Public ReadOnly Property ViewUrl As String
+            Get
+                Return TableVar & "view.aspx?" & KeyUrl
             End Get
         End Property
 
@@ -275,6 +343,22 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public WriteOnly Property QueryStringValue As Object
             Set(value As Object)
                 CurrentValue = value
+            End Set
+        End Property
+
+        ' The caption of the field's n-th value (of a checkbox or radio list); none has one here,
+        ' so the pages show their own
+        Public Function FldTagCaption(n As Integer) As String
+            Return ""
+        End Function
+
+        ' The value of a detail table's master key, kept in session
+        Public Property SessionValue As Object
+            Get
+                Return ew_Session(EW_PROJECT_NAME & "_" & TblVar & "_" & FldName & "_SessionValue")
+            End Get
+            Set(value As Object)
+                ew_Session(EW_PROJECT_NAME & "_" & TblVar & "_" & FldName & "_SessionValue") = value
             End Set
         End Property
 

@@ -1,0 +1,1 @@
+<%@ Page Language="VB" CodeBehind="ewlookup.aspx.vb" Inherits="ewlookup" %>
