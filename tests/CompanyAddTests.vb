@@ -35,6 +35,13 @@ Public Class CompanyAddTests
         Assert.Equal(HttpStatusCode.Found, answer.StatusCode)
         Dim id As String = Site.Query("SELECT CompanyID FROM Company WHERE Name_Unused = 'Delta Travel'")
         Assert.Equal("1:Delta Travel,2:دلتا", Site.Query("SELECT GROUP_CONCAT(LanguageID || ':' || Name) FROM (SELECT * FROM CompanyDictionary WHERE CompanyID = " & id & " ORDER BY LanguageID)"))
+        ' A copy starts from the company's rows and keeps its logo
+        page = browser.GetStringAsync("Companyadd.aspx?CompanyID=" & id & "&showdetail=CompanyDictionary").Result
+        Assert.Contains("value=""دلتا""", page)
+        Dim form As String() = CompanyForm("Delta Copy", "key_count", "1", "x1_LanguageID", "2", "x1_Name", "نسخة")
+        form(Array.IndexOf(form, "a_CompanyLogo") + 1) = "1"
+        Assert.Equal(HttpStatusCode.Found, browser.PostAsync("Companyadd.aspx?showdetail=CompanyDictionary", Site.MultipartForm("x_CompanyLogo", "", {}, form)).Result.StatusCode)
+        Assert.Equal(Site.Query("SELECT CompanyLogo FROM Company WHERE CompanyID = " & id) & "|نسخة", Site.Query("SELECT CompanyLogo || '|' || Name FROM Company JOIN CompanyDictionary USING (CompanyID) WHERE Name_Unused = 'Delta Copy'"))
         ' A dictionary row without its language is refused with the company, which is not added
         page = browser.PostAsync("Companyadd.aspx?showdetail=CompanyDictionary", Site.MultipartForm("x_CompanyLogo", "d.png", {1}, CompanyForm("Omega Travel",
             "key_count", "1", "x1_LanguageID", "", "x1_Name", "Omega"))).Result.Content.ReadAsStringAsync().Result

@@ -89,6 +89,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         End Function
 
         Public Sub BeginTrans()
+            CloseTempDataReader()
             Trans = Conn.BeginTransaction()
         End Sub
 

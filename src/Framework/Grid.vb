@@ -50,7 +50,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
                     fld.CurrentValue = ObjForm.GetValue("x_" & fld.FldName)
                 ElseIf CopiedRows IsNot Nothing AndAlso row <= CopiedRows.Count Then
                     fld.CurrentValue = CType(CopiedRows(row - 1), OrderedDictionary)(fld.FldName)
-                ElseIf fld.FldName = "LanguageID" AndAlso row <= Languages.Count Then
+                ElseIf fld.FldName = "LanguageID" AndAlso CopiedRows Is Nothing AndAlso row <= Languages.Count Then
                     fld.CurrentValue = CType(Languages(row - 1), OrderedDictionary)(0)
                 Else
                     fld.CurrentValue = ""
