@@ -37,3 +37,5 @@ CREATE TABLE [dbo].[Company] (
     [Date_Edit] datetime NULL
 )
 GO
+INSERT INTO [dbo].[Company] ([Name_Unused], [CompanyCode], [AgentID], [CountryID], [CityID], [CurrencyID], [Show_The_Travel_System_Website]) VALUES (N'The Travel System', N'TTS', 1, 1, 1, 1, 1)
+GO

@@ -22,6 +22,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     Public emptywrk As Boolean
     Public alwrk As ArrayList
     Public odwrk As OrderedDictionary
+    Public armultiwrk As String()
     Public sSqlWrk As String
     Public sWhereWrk As String
 
@@ -36,6 +37,8 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     Public Company As cCompany
     Public CompanyDictionary As cCompanyDictionary
     Public CompanyDictionary_grid As cCompanyDictionary_grid
+    Public Company_AboutDictionary As cCompany_AboutDictionary
+    Public Company_AboutDictionary_grid As cCompany_AboutDictionary_grid
 
     ' The current page object, table and form error: one of each per request.
     Public Shared Property CurrentPage As AspNetMakerPage
@@ -114,6 +117,13 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public ReadOnly Property TableName As String
             Get
                 Return m_TableName
+            End Get
+        End Property
+
+        ' The name of the page's form, such as fCompany_Aboutadd
+        Public ReadOnly Property FormName As String
+            Get
+                Return "f" & m_TableName & m_PageID
             End Get
         End Property
 
@@ -334,6 +344,21 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     ' What stands between two options of a value shown
     Public Shared Function ew_ViewOptionSeparator(index As Integer) As String
         Return ", "
+    End Function
+
+    ' The table around a list of options in repeatCount columns: part 1 opens an option's cell
+    ' (and its row, and the table), part 2 closes them; lastIndex is the last option's index
+    Public Shared Function ew_RepeatColumnTable(lastIndex As Integer, index As Integer, repeatCount As Integer, part As Integer) As String
+        If part = 1 Then Return If(index = 0, "<table class=""" & EW_ITEM_TABLE_CLASS & """>", "") & If(index Mod repeatCount = 0, "<tr>", "") & "<td>"
+        Return "</td>" & If(index Mod repeatCount = repeatCount - 1 OrElse index = lastIndex, "</tr>", "") & If(index = lastIndex, "</table>", "")
+    End Function
+
+    ' The classes of an option list's table, and of the hidden template of its options
+    Public Const EW_ITEM_TABLE_CLASS As String = "ewItemTable"
+    Public Const EW_TEMPLATE_CLASS As String = "ewTemplate"
+
+    Public Shared Function ew_ClientValidate() As Boolean
+        Return EW_CLIENT_VALIDATE
     End Function
 
     Public Shared Function ew_BtnCaption(caption As String) As String

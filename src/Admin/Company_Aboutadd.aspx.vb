@@ -1,6 +1,7 @@
+Imports AspNetMaker9_Travel_System_Centralized
 Imports System.Web
 
-Partial Class Company_Aboutadd
+Partial Public Class Company_Aboutadd
     Inherits AspNetMaker9_Travel_System_Centralized
 
     ''' <summary>
@@ -69,6 +70,7 @@ Partial Class Company_Aboutadd
         Private sSqlWrk As String
         Private sWhereWrk As String
         Private sFilterWrk As String
+        Private sLookupTblFilter As String
         Private arwrk As String()
         Private alwrk As ArrayList
         Private odwrk As System.Collections.Specialized.OrderedDictionary ' Data

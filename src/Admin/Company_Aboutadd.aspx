@@ -1,9 +1,8 @@
-<%@ Page Language="VB" MasterPageFile="masterpage.master" CodePage="65001" CodeFile="Company_Aboutadd.aspx.vb" Inherits="Company_Aboutadd" %>
+<%@ Page Language="VB" MasterPageFile="masterpage.master" CodePage="65001" CodeBehind="Company_Aboutadd.aspx.vb" Inherits="Company_Aboutadd" %>
 <%@ Import Namespace="System.Data" %>
 <%@ Import Namespace="AspNetMaker9_Travel_System_Centralized" %>
 <asp:Content ContentPlaceHolderID="Content" Runat="Server">
 <script type="text/javascript">
-<!--
 var Company_About_add = new ew_Page("Company_About_add");
 
 // extend page with ValidateForm function
@@ -41,16 +40,13 @@ var CurrentPageID = Company_About_add.PageID = "add"; // Page ID
 var ewForceSubmit = false; // If TRUE then force submit after script
 var CurrentForm = document.forms[Company_About_add.FormName];
 Company_About_add.ValidateRequired = true; // uses JavaScript validation
-//-->
 </script>
 <script type="text/javascript">
-<!--
 <% If ew_ClientValidate Then %>
 Company_About_add.ValidateRequired = true; // uses JavaScript validation
 <% Else %>
 Company_About_add.ValidateRequired = false; // no JavaScript validation
 <% End If %>
-//-->
 </script>
 <p><%= Language.Phrase("Add") %>&nbsp;<%= Language.Phrase("TblTypeTABLE") %><%= Company_About.TableCaption %></p>
 <p class="aspnetmaker"><a href="<%= Company_About.ReturnUrl %>"><%= Language.Phrase("GoBack") %></a></p>
