@@ -3,7 +3,7 @@
 Module TSql
     Private ReadOnly Rules As (Pattern As Regex, Replacement As String)() = {
         (New Regex("\[dbo\]\.|\bdbo\.", RegexOptions.IgnoreCase), ""),
-        (New Regex("\bN'", RegexOptions.None), "'"),
+        (New Regex("(?<!['\w])N'", RegexOptions.None), "'"),
         (New Regex("\bGETDATE\(\)", RegexOptions.IgnoreCase), "strftime('%Y-%m-%d %H:%M:%f','now','localtime')"),
         (New Regex("\bSCOPE_IDENTITY\(\)|@@IDENTITY\b", RegexOptions.IgnoreCase), "last_insert_rowid()"),
         (New Regex("\bISNULL\(", RegexOptions.IgnoreCase), "IFNULL("),
