@@ -48,12 +48,17 @@ Public Class UserTypeListTests
     End Sub
 
     <Fact>
-    Public Sub AUserWithoutListPermissionSeesTheMessage()
+    Public Sub PermissionsComeFromTheUsersLevel()
         Site.Query("INSERT INTO Users (UserName, Password, FullName, UserTypeID) SELECT 'agent', 'secret', 'Agent', 7 WHERE NOT EXISTS (SELECT 1 FROM Users WHERE UserName = 'agent')")
-        Dim browser As HttpClient = Site.Client()
+        Dim browser As HttpClient = Site.Client(followRedirects:=False)
         browser.PostAsync("login.aspx", Site.Form("username", "agent", "password", "secret")).Wait()
         Dim page As String = browser.GetStringAsync("UserTypelist.aspx").Result
         Assert.Contains("You do not have permission to access this page", page)
         Assert.Empty(Names(page))
+        Assert.EndsWith("HomeSectionlist.aspx", browser.GetAsync("HomeSectionadd.aspx").Result.Headers.Location.OriginalString)
+        Site.Query("INSERT OR REPLACE INTO UserTypePermissions (UserTypeID, TableName, Permission) VALUES (7, 'UserType', 8)")
+        page = browser.GetStringAsync("UserTypelist.aspx").Result
+        Assert.Equal(20, Names(page).Length)
+        Assert.DoesNotContain("UserTypeadd.aspx", page)
     End Sub
 End Class
