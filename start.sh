@@ -57,5 +57,5 @@ PATH="$ROOT/stubs:$PATH" fastcgi-mono-server4 /applications=/:"$ROOT/src" /socke
 pids+=($!); wait_port "$FASTCGI_PORT" "Mono's FastCGI server" $!
 nginx -c "$RUN_DIR/nginx.conf" -p "$RUN_DIR" &
 pids+=($!); wait_port "$HTTP_PORT" "nginx" $!
-echo "The site runs at http://127.0.0.1:$HTTP_PORT/Admin/ (Ctrl-C stops it)"
+echo "The site runs at http://127.0.0.1:$HTTP_PORT/Admin/login.aspx (Ctrl-C stops it)"
 wait
