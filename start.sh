@@ -7,8 +7,9 @@ ROOT=$(cd "$(dirname "$0")" && pwd)
 export SQL_PORT MONO_IOMAP=all
 mkdir -p "$RUN_DIR/tmp"
 if [ -z "${NO_BUILD:-}" ]; then
-  dotnet build -v q -nologo "$ROOT/src/App.vbproj" >"$RUN_DIR/build.log" || { cat "$RUN_DIR/build.log"; exit 1; }
-  dotnet build -v q -nologo "$ROOT/stubs/SqlServer/SqlServer.vbproj" >>"$RUN_DIR/build.log" || { cat "$RUN_DIR/build.log"; exit 1; }
+  for project in src/App.vbproj stubs/SqlServer/SqlServer.vbproj; do
+    dotnet build -v q -nologo "$ROOT/$project" >"$RUN_DIR/build.log" || { cat "$RUN_DIR/build.log"; exit 1; }
+  done
 fi
 
 cat >"$RUN_DIR/nginx.conf" <<CONF

@@ -21,7 +21,7 @@ Partial Public Class Company_Aboutdelete
 
         Public Sub New(ByRef APage As AspNetMaker9_Travel_System_Centralized)
             If APage.Company_About Is Nothing Then APage.Company_About = New cCompany_About(Me)
-            Init(APage, APage.Company_About, "AboutID")
+            Init(APage, APage.Company_About)
         End Sub
     End Class
 End Class

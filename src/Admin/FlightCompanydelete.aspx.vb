@@ -21,7 +21,7 @@ Partial Public Class FlightCompanydelete
 
         Public Sub New(ByRef APage As AspNetMaker9_Travel_System_Centralized)
             If APage.FlightCompany Is Nothing Then APage.FlightCompany = New cFlightCompany(Me)
-            Init(APage, APage.FlightCompany, "FlightCompanyID")
+            Init(APage, APage.FlightCompany)
         End Sub
     End Class
 End Class

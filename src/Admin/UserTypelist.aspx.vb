@@ -81,11 +81,11 @@ Partial Public Class UserTypelist
         Public Sub Page_Main()
             Dim recPerPage As String = If(ew_Get("RecPerPage") <> "", ew_Get("RecPerPage"), ObjForm.GetValue("RecPerPage"))
             If ew_NotEmpty(recPerPage) AndAlso ew_CheckInteger(recPerPage) Then
-                ew_Session(EW_PROJECT_NAME & "_UserType_RecPerPage") = CInt(recPerPage)
-                ew_Session(EW_PROJECT_NAME & "_UserType_Start") = 1
+                UserType.SessionValue("RecPerPage") = CInt(recPerPage)
+                UserType.SessionValue("Start") = 1
             End If
-            If ew_Session(EW_PROJECT_NAME & "_UserType_RecPerPage") IsNot Nothing Then DisplayRecs = CInt(ew_Session(EW_PROJECT_NAME & "_UserType_RecPerPage"))
-            If ew_Get("order") <> "" Then ew_Session(EW_PROJECT_NAME & "_UserType_Start") = 1
+            If UserType.SessionValue("RecPerPage") IsNot Nothing Then DisplayRecs = CInt(UserType.SessionValue("RecPerPage"))
+            If ew_Get("order") <> "" Then UserType.SessionValue("Start") = 1
             OrderBy = UserType.SetUpSortOrder()
         End Sub
 
@@ -98,18 +98,17 @@ Partial Public Class UserTypelist
 
         ' The first row of the page: ?start=n, ?pageno=n, else the one kept in session
         Public Sub SetUpStartRec()
-            Dim key As String = EW_PROJECT_NAME & "_UserType_Start"
             If ew_CheckInteger(ew_Get("start")) AndAlso ew_NotEmpty(ew_Get("start")) Then
                 StartRec = CInt(ew_Get("start"))
             ElseIf ew_CheckInteger(ew_Get("pageno")) AndAlso ew_NotEmpty(ew_Get("pageno")) Then
                 StartRec = (CInt(ew_Get("pageno")) - 1) * DisplayRecs + 1
-            ElseIf ew_Session(key) IsNot Nothing Then
-                StartRec = CInt(ew_Session(key))
+            ElseIf UserType.SessionValue("Start") IsNot Nothing Then
+                StartRec = CInt(UserType.SessionValue("Start"))
             End If
             If StartRec > TotalRecs Then StartRec = TotalRecs
             If StartRec < 1 Then StartRec = 1
             If DisplayRecs > 0 Then StartRec = ((StartRec - 1) \ DisplayRecs) * DisplayRecs + 1
-            ew_Session(key) = StartRec
+            UserType.SessionValue("Start") = StartRec
         End Sub
 
         Public Sub LoadRowValues(dr As SqlDataReader)

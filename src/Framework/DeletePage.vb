@@ -13,13 +13,13 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Private KeyName As String
         Private KeyParameters As New OrderedDictionary()
 
-        Protected Sub Init(page As AspNetMaker9_Travel_System_Centralized, table As cTable, keyName As String)
+        Protected Sub Init(page As AspNetMaker9_Travel_System_Centralized, table As cTable)
             m_ParentPage = page
             m_Page = Me
             m_PageID = "delete"
             m_TableName = table.TableName
             m_Table = table
-            Me.KeyName = keyName
+            KeyName = table.KeyFieldNames(0)
             ListPage = table.TableVar & "list.aspx"
             CurrentTable = table
             If Language Is Nothing Then Language = New cLanguage(Me)

@@ -44,16 +44,15 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         ' Checks the user name and password against [dbo].[Users]; on a match the user is signed in.
         Public Function ValidateUser(userName As String, password As String) As Boolean
             If ew_Empty(userName) OrElse ew_Empty(password) Then Return False
-            Using cmd As New SqlCommand("SELECT [UserID], [Password], [UserTypeID], [CompanyID] FROM [dbo].[Users] WHERE [UserName] = @UserName", Page.Conn.Conn)
-                cmd.Parameters.AddWithValue("@UserName", userName.Trim())
-                Using dr As SqlDataReader = cmd.ExecuteReader()
-                    If Not dr.Read() OrElse Convert.ToString(dr("Password")) <> password Then Return False
-                    SessionValue("Status") = "login"
-                    SessionValue("UserName") = userName.Trim()
-                    SessionValue("UserID") = dr("UserID")
-                    SessionValue("UserLevel") = dr("UserTypeID")
-                    SessionValue("ParentUserID") = dr("CompanyID")
-                End Using
+            Dim parameters As New OrderedDictionary()
+            parameters("@UserName") = userName.Trim()
+            Using dr As SqlDataReader = Page.Conn.GetDataReader("SELECT [UserID], [Password], [UserTypeID], [CompanyID] FROM [dbo].[Users] WHERE [UserName] = @UserName", parameters)
+                If Not dr.Read() OrElse Convert.ToString(dr("Password")) <> password Then Return False
+                SessionValue("Status") = "login"
+                SessionValue("UserName") = userName.Trim()
+                SessionValue("UserID") = dr("UserID")
+                SessionValue("UserLevel") = dr("UserTypeID")
+                SessionValue("ParentUserID") = dr("CompanyID")
             End Using
             Return True
         End Function
@@ -67,12 +66,11 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
                 CurrentUserLevel = PermissionAdd Or PermissionDelete Or PermissionEdit Or PermissionList
                 Return
             End If
-            Using cmd As New SqlCommand("SELECT [Permission] FROM [dbo].[UserTypePermissions] WHERE [UserTypeID] = @UserTypeID AND [TableName] = @TableName", Page.Conn.Conn)
-                cmd.Parameters.AddWithValue("@UserTypeID", level)
-                cmd.Parameters.AddWithValue("@TableName", tableName)
-                Dim permission As Object = cmd.ExecuteScalar()
-                If permission IsNot Nothing AndAlso Not IsDBNull(permission) Then CurrentUserLevel = Convert.ToInt32(permission)
-            End Using
+            Dim parameters As New OrderedDictionary()
+            parameters("@UserTypeID") = level
+            parameters("@TableName") = tableName
+            Dim permission As Object = Page.Conn.ExecuteScalar("SELECT [Permission] FROM [dbo].[UserTypePermissions] WHERE [UserTypeID] = @UserTypeID AND [TableName] = @TableName", parameters)
+            If permission IsNot Nothing AndAlso Not IsDBNull(permission) Then CurrentUserLevel = Convert.ToInt32(permission)
         End Sub
 
         Public ReadOnly Property CanAdd As Boolean

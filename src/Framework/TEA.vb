@@ -22,7 +22,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             For i As Integer = 0 To bytes.Length - 1 Step 8
                 Dim v0 As UInteger = BitConverter.ToUInt32(bytes, i), v1 As UInteger = BitConverter.ToUInt32(bytes, i + 4), sum As UInteger = 0
                 For round As Integer = 1 To 32
-                    sum = CUInt((CULng(sum) + Delta) And &HFFFFFFFFUL)
+                    sum = Add(sum, Delta)
                     v0 = Add(v0, Mix(v1, sum, k(0), k(1)))
                     v1 = Add(v1, Mix(v0, sum, k(2), k(3)))
                 Next
@@ -42,7 +42,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
                 For round As Integer = 1 To 32
                     v1 = Subtract(v1, Mix(v0, sum, k(2), k(3)))
                     v0 = Subtract(v0, Mix(v1, sum, k(0), k(1)))
-                    sum = CUInt((CULng(sum) + &H100000000UL - Delta) And &HFFFFFFFFUL)
+                    sum = Subtract(sum, Delta)
                 Next
                 bytes.AddRange(BitConverter.GetBytes(v0)) : bytes.AddRange(BitConverter.GetBytes(v1))
             Next

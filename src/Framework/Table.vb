@@ -46,7 +46,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public RowAttrs As New cAttributes()
         Public Fields As New List(Of cField)
         Protected Page As AspNetMakerPage
-        Protected KeyFieldNames As String()
+        Public ReadOnly KeyFieldNames As String()
         Protected DefaultOrderBy As String = ""
 
         Public Sub New(page As AspNetMakerPage, tableVar As String, tableName As String, tableCaption As String, ParamArray keyFieldNames As String())
@@ -100,17 +100,13 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         ' Updates the current row (by its key) with the values of rnew
         Public Function Update(rnew As OrderedDictionary) As Integer
-            Dim sets As New List(Of String), where As New List(Of String)
+            Dim sets As New List(Of String)
             Dim values As New OrderedDictionary()
             For Each entry As DictionaryEntry In rnew
                 sets.Add("[" & CStr(entry.Key) & "] = @" & CStr(entry.Key))
                 values("@" & CStr(entry.Key)) = entry.Value
             Next
-            For Each name As String In KeyFieldNames
-                where.Add("[" & name & "] = @key_" & name)
-                values("@key_" & name) = Field(name).CurrentValue
-            Next
-            Return Page.Conn.Execute("UPDATE [dbo].[" & TableName & "] SET " & String.Join(", ", sets) & " WHERE " & String.Join(" AND ", where), values)
+            Return Page.Conn.Execute("UPDATE [dbo].[" & TableName & "] SET " & String.Join(", ", sets) & " WHERE " & KeyCondition(values, Function(name) Field(name).CurrentValue), values)
         End Function
 
         ' The address that sorts the list by the field: ascending first, then the other way
@@ -142,12 +138,18 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         ' Deletes the row by its key
         Public Function Delete(row As OrderedDictionary) As Integer
-            Dim where As New List(Of String), values As New OrderedDictionary()
+            Dim values As New OrderedDictionary()
+            Return Page.Conn.Execute("DELETE FROM [dbo].[" & TableName & "] WHERE " & KeyCondition(values, Function(name) row(name)), values)
+        End Function
+
+        ' The condition of a row's key, its values (by key field name) added to the parameters
+        Private Function KeyCondition(values As OrderedDictionary, keyValue As Func(Of String, Object)) As String
+            Dim where As New List(Of String)
             For Each name As String In KeyFieldNames
-                where.Add("[" & name & "] = @" & name)
-                values("@" & name) = row(name)
+                where.Add("[" & name & "] = @key_" & name)
+                values("@key_" & name) = keyValue(name)
             Next
-            Return Page.Conn.Execute("DELETE FROM [dbo].[" & TableName & "] WHERE " & String.Join(" AND ", where), values)
+            Return String.Join(" AND ", where)
         End Function
 
         Public ReadOnly Property RowAttributes As String
@@ -157,7 +159,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         End Property
 
         ' Values kept for the table in this session
-        Private Property SessionValue(name As String) As Object
+        Public Property SessionValue(name As String) As Object
             Get
                 Return ew_Session(EW_PROJECT_NAME & "_" & TableVar & "_" & name)
             End Get
@@ -224,11 +226,11 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         ' The page to go back to: the one set for the table in this session, else its list page
         Public Property ReturnUrl As String
             Get
-                Dim url As String = Convert.ToString(ew_Session(EW_PROJECT_NAME & "_" & TableVar & "_return"))
+                Dim url As String = Convert.ToString(SessionValue("return"))
                 Return If(url = "", TableVar & "list.aspx", url)
             End Get
             Set(value As String)
-                ew_Session(EW_PROJECT_NAME & "_" & TableVar & "_return") = value
+                SessionValue("return") = value
             End Set
         End Property
 

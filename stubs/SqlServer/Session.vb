@@ -199,9 +199,7 @@ Public Class Session
                 End Using
             Next
         Catch ex As Exception When TypeOf ex Is SqliteException OrElse TypeOf ex Is InvalidOperationException OrElse TypeOf ex Is FormatException
-            w.ErrorToken(ex.Message)
-            w.Done(If(inProc, &HFE, &HFD), 2, 0, 0)
-            Return w
+            Return ErrorResult(ex.Message, inProc)
         End Try
         If inProc Then
             w.Write(CByte(&H79)) : w.Write(0)

@@ -5,7 +5,7 @@ Imports System.Numerics
 Public Class Tokens
     Inherits BinaryWriter
     Friend Shared ReadOnly Collation As Byte() = {&H9, &H4, &HD0, &H0, &H34} ' Latin1_General, case-insensitive
-    Private Shared ReadOnly Epoch As New DateTime(1900, 1, 1)
+    Friend Shared ReadOnly Epoch As New DateTime(1900, 1, 1)
 
     Public Sub New()
         MyBase.New(New MemoryStream(), Encoding.Unicode)
@@ -231,9 +231,9 @@ Public Module TdsValue
             Case &H3D, &H3A, &H6F
                 Dim d As DateTime
                 If data.Length = 4 Then
-                    d = New DateTime(1900, 1, 1).AddDays(BitConverter.ToUInt16(data, 0)).AddMinutes(BitConverter.ToUInt16(data, 2))
+                    d = Tokens.Epoch.AddDays(BitConverter.ToUInt16(data, 0)).AddMinutes(BitConverter.ToUInt16(data, 2))
                 Else
-                    d = New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(data, 0)).AddMilliseconds(Math.Round(BitConverter.ToUInt32(data, 4) / 0.3))
+                    d = Tokens.Epoch.AddDays(BitConverter.ToInt32(data, 0)).AddMilliseconds(Math.Round(BitConverter.ToUInt32(data, 4) / 0.3))
                 End If
                 Return d.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture)
             Case &H28, &H2A, &H2B
