@@ -1876,10 +1876,10 @@ Public Class Companyadd
                 Company.Address.SetDbValue(RsNew, Company.Address.CurrentValue, DBNull.Value, False)
 
                 ' Field BestOffers_OfferActivation
-                Company.BestOffers_OfferActivation.SetDbValue(RsNew, If(Company.BestOffers_OfferActivation.CurrentValue <> "" AndAlso Not IsDBNull(Company.BestOffers_OfferActivation.CurrentValue), True, False), DBNull.Value, False)
+                Company.BestOffers_OfferActivation.SetDbValue(RsNew, ew_ConvertToBool(Company.BestOffers_OfferActivation.CurrentValue), DBNull.Value, False)
 
                 ' Field UmrahPrice_OfferActivation
-                Company.UmrahPrice_OfferActivation.SetDbValue(RsNew, If(Company.UmrahPrice_OfferActivation.CurrentValue <> "" AndAlso Not IsDBNull(Company.UmrahPrice_OfferActivation.CurrentValue), True, False), DBNull.Value, False)
+                Company.UmrahPrice_OfferActivation.SetDbValue(RsNew, ew_ConvertToBool(Company.UmrahPrice_OfferActivation.CurrentValue), DBNull.Value, False)
 
                 ' Field GoogleAnalytics
                 Company.GoogleAnalytics.SetDbValue(RsNew, Company.GoogleAnalytics.CurrentValue, DBNull.Value, False)
@@ -1894,10 +1894,10 @@ Public Class Companyadd
                 Company.MetaDescription.SetDbValue(RsNew, Company.MetaDescription.CurrentValue, DBNull.Value, False)
 
                 ' Field Show_The_Travel_System_Website
-                Company.Show_The_Travel_System_Website.SetDbValue(RsNew, If(Company.Show_The_Travel_System_Website.CurrentValue <> "" AndAlso Not IsDBNull(Company.Show_The_Travel_System_Website.CurrentValue), True, False), DBNull.Value, False)
+                Company.Show_The_Travel_System_Website.SetDbValue(RsNew, ew_ConvertToBool(Company.Show_The_Travel_System_Website.CurrentValue), DBNull.Value, False)
 
                 ' Field Special_The_Travel_System_Website
-                Company.Special_The_Travel_System_Website.SetDbValue(RsNew, If(Company.Special_The_Travel_System_Website.CurrentValue <> "" AndAlso Not IsDBNull(Company.Special_The_Travel_System_Website.CurrentValue), True, False), DBNull.Value, False)
+                Company.Special_The_Travel_System_Website.SetDbValue(RsNew, ew_ConvertToBool(Company.Special_The_Travel_System_Website.CurrentValue), DBNull.Value, False)
 
                 ' Field CurrencyID
                 Company.CurrencyID.SetDbValue(RsNew, Company.CurrencyID.CurrentValue, DBNull.Value, False)
@@ -1913,7 +1913,8 @@ Public Class Companyadd
                 RsNew("Date_Add") = Company.Date_Add.DbValue
             Catch e As Exception
                 ' A failure while building RsNew returns before Row_Inserting, the file save and
-                ' the insert.
+                ' the insert, and rolls back the transaction begun above.
+                If ew_NotEmpty(Company.CurrentDetailTable) Then Conn.RollbackTrans()
                 FailureMessage = e.Message
                 Return False
             End Try

@@ -20,6 +20,9 @@ Public Class CompanyAboutAddTests
         Dim answer As HttpResponseMessage = browser.PostAsync("Company_Aboutadd.aspx", AboutForm("Our story", "2")).Result
         Assert.EndsWith("Company_Aboutlist.aspx", answer.Headers.Location.OriginalString)
         Assert.Equal("1|2|1|1,2|1", Site.Query("SELECT CompanyID || '|' || Sort || '|' || Show || '|' || ApplicationIDs || '|' || UserID_Add FROM Company_About WHERE Title_Unused = 'Our story'"))
+        ' A "0" for Show, the value of its No option, is stored as false
+        browser.PostAsync("Company_Aboutadd.aspx", Site.Form("a_add", "A", "x_CompanyID", "1", "x_Title_Unused", "Hidden story", "x_Sort", "3", "x_Show", "0", "x_ApplicationIDs", "1")).Wait()
+        Assert.Equal("0", Site.Query("SELECT Show FROM Company_About WHERE Title_Unused = 'Hidden story'"))
     End Sub
 
     <Fact>

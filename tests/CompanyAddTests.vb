@@ -23,6 +23,12 @@ Public Class CompanyAddTests
         Dim stored As String = Path.Combine(Site.Root, "src", "uploads", logo)
         Assert.Equal(New Byte() {4, 5}, File.ReadAllBytes(stored))
         File.Delete(stored)
+        ' A "0", the value of a yes/no field's No option, is stored as false
+        Dim form As String() = CompanyForm("Quiet Travel", "x_BestOffers_OfferActivation", "0", "x_UmrahPrice_OfferActivation", "0", "x_Special_The_Travel_System_Website", "0")
+        form(Array.IndexOf(form, "x_Show_The_Travel_System_Website") + 1) = "0"
+        Assert.Equal(HttpStatusCode.Found, browser.PostAsync("Companyadd.aspx", Site.MultipartForm("x_CompanyLogo", logo, {6}, form)).Result.StatusCode)
+        Assert.Equal("0|0|0|0", Site.Query("SELECT BestOffers_OfferActivation || '|' || UmrahPrice_OfferActivation || '|' || Show_The_Travel_System_Website || '|' || Special_The_Travel_System_Website FROM Company WHERE Name_Unused = 'Quiet Travel'"))
+        File.Delete(stored)
     End Sub
 
     <Fact>

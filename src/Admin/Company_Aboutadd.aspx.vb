@@ -1022,7 +1022,7 @@ Partial Public Class Company_Aboutadd
                 Company_About.Sort.SetDbValue(rsnew, Company_About.Sort.CurrentValue, DBNull.Value, False)
 
                 ' Field Show
-                Company_About.Show.SetDbValue(rsnew, If(Company_About.Show.CurrentValue <> "" AndAlso Not IsDBNull(Company_About.Show.CurrentValue), True, False), DBNull.Value, False)
+                Company_About.Show.SetDbValue(rsnew, ew_ConvertToBool(Company_About.Show.CurrentValue), DBNull.Value, False)
 
                 ' Field ApplicationIDs
                 Company_About.ApplicationIDs.SetDbValue(rsnew, Company_About.ApplicationIDs.CurrentValue, DBNull.Value, False)
@@ -1035,6 +1035,7 @@ Partial Public Class Company_Aboutadd
                 Company_About.Date_Add.DbValue = ew_CurrentDateTime()
                 rsnew("Date_Add") = Company_About.Date_Add.DbValue ' Get current Date Time
             Catch ex As Exception
+                If ew_NotEmpty(Company_About.CurrentDetailTable) Then Me.Conn.RollbackTrans()
                 FailureMessage = ex.Message
                 Return False
             End Try
