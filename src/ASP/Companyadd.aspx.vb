@@ -58,7 +58,7 @@ Public Class Companyadd
         __w.Write(Language.Phrase("Add"))
         __w.Write("&nbsp;")
         __w.Write(Language.Phrase("TblTypeTABLE"))
-        __w.Write(CType(Company, cTable).TableCaption)
+        __w.Write(Company.TableCaption)
         __w.Write("</p>" & vbCrLf & "<p class=""aspnetmaker""><a href=""")
         __w.Write(Company.ReturnUrl)
         __w.Write(""">")
@@ -69,7 +69,7 @@ Public Class Companyadd
         Me.WriteUTF8ResourceString(__w, 25000, 437, True)
         If Company.Name_Unused.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Name_Unused""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.Name_Unused.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -85,7 +85,7 @@ Public Class Companyadd
         End If
         If Company.CompanyCode.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_CompanyCode""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.CompanyCode.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -102,7 +102,7 @@ Public Class Companyadd
         Dim sDetailQry As String
         If Company.AgentID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_AgentID""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.AgentID.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -146,7 +146,7 @@ Public Class Companyadd
         End If
         If Company.CountryID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_CountryID""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.CountryID.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -191,7 +191,7 @@ Public Class Companyadd
         End If
         If Company.CityID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_CityID""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.CityID.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -234,7 +234,7 @@ Public Class Companyadd
         End If
         If Company.CompanyLogo.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_CompanyLogo""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.CompanyLogo.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -276,7 +276,7 @@ Public Class Companyadd
         End If
         If Company.WebSite.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_WebSite""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.WebSite.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -291,7 +291,7 @@ Public Class Companyadd
         End If
         If Company.zEmail.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_zEmail""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.zEmail.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -306,7 +306,7 @@ Public Class Companyadd
         End If
         If Company.SenderEmail.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_SenderEmail""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.SenderEmail.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -321,7 +321,7 @@ Public Class Companyadd
         End If
         If Company.SenderName.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_SenderName""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.SenderName.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -336,7 +336,7 @@ Public Class Companyadd
         End If
         If Company.BCC.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_BCC""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.BCC.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -351,7 +351,7 @@ Public Class Companyadd
         End If
         If Company.HotLine.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_HotLine""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.HotLine.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -366,7 +366,7 @@ Public Class Companyadd
         End If
         If Company.Phone.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Phone""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.Phone.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -381,7 +381,7 @@ Public Class Companyadd
         End If
         If Company.Fax.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Fax""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.Fax.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -396,7 +396,7 @@ Public Class Companyadd
         End If
         If Company.GoogleMap.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_GoogleMap""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.GoogleMap.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -411,7 +411,7 @@ Public Class Companyadd
         End If
         If Company.Address.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Address""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.Address.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -426,7 +426,7 @@ Public Class Companyadd
         End If
         If Company.BestOffers_OfferActivation.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_BestOffers_OfferActivation""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.BestOffers_OfferActivation.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -446,7 +446,7 @@ Public Class Companyadd
         End If
         If Company.UmrahPrice_OfferActivation.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_UmrahPrice_OfferActivation""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.UmrahPrice_OfferActivation.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -466,7 +466,7 @@ Public Class Companyadd
         End If
         If Company.GoogleAnalytics.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_GoogleAnalytics""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.GoogleAnalytics.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -481,7 +481,7 @@ Public Class Companyadd
         End If
         If Company.BrawserTitle.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_BrawserTitle""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.BrawserTitle.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -496,7 +496,7 @@ Public Class Companyadd
         End If
         If Company.MetaKeyword.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_MetaKeyword""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.MetaKeyword.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -511,7 +511,7 @@ Public Class Companyadd
         End If
         If Company.MetaDescription.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_MetaDescription""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.MetaDescription.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -526,7 +526,7 @@ Public Class Companyadd
         End If
         If Company.Show_The_Travel_System_Website.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Show_The_Travel_System_Website""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.Show_The_Travel_System_Website.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -546,7 +546,7 @@ Public Class Companyadd
         End If
         If Company.Special_The_Travel_System_Website.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Special_The_Travel_System_Website""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.Special_The_Travel_System_Website.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -566,7 +566,7 @@ Public Class Companyadd
         End If
         If Company.CurrencyID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_CurrencyID""")
-            __w.Write(CType(Company, cTable).RowAttributes)
+            __w.Write(Company.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company.CurrencyID.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))

@@ -58,7 +58,7 @@ Public Class zLanguageedit
         writer.Write(Language.Phrase("Edit"))
         writer.Write("&nbsp;")
         writer.Write(Language.Phrase("TblTypeVIEW"))
-        writer.Write(CType(zLanguage, AspNetMaker9_Travel_System_Centralized.cTable).TableCaption)
+        writer.Write(zLanguage.TableCaption)
         writer.Write("</p>" & vbCrLf & "<p class=""aspnetmaker""><a href=""")
         writer.Write(zLanguage.ReturnUrl)
         writer.Write(""">")
@@ -70,7 +70,7 @@ Public Class zLanguageedit
         ' A row that is not Visible is omitted entirely, so its input is not posted back.
         If zLanguage.LanguageID.Visible Then
             writer.Write(vbCrLf & vbTab & "<tr id=""r_LanguageID""")
-            writer.Write(CType(zLanguage, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            writer.Write(zLanguage.RowAttributes)
             writer.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             writer.Write(zLanguage.LanguageID.FldCaption)
             writer.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -89,7 +89,7 @@ Public Class zLanguageedit
         End If
         If zLanguage.LanguageName.Visible Then
             writer.Write(vbCrLf & vbTab & "<tr id=""r_LanguageName""")
-            writer.Write(CType(zLanguage, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            writer.Write(zLanguage.RowAttributes)
             writer.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             writer.Write(zLanguage.LanguageName.FldCaption)
             ' Only LanguageName carries the required marker, matching the required check in the
@@ -109,7 +109,7 @@ Public Class zLanguageedit
         End If
         If zLanguage.LanguageCode.Visible Then
             writer.Write(vbCrLf & vbTab & "<tr id=""r_LanguageCode""")
-            writer.Write(CType(zLanguage, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            writer.Write(zLanguage.RowAttributes)
             writer.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             writer.Write(zLanguage.LanguageCode.FldCaption)
             writer.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -124,7 +124,7 @@ Public Class zLanguageedit
         End If
         If zLanguage.Description.Visible Then
             writer.Write(vbCrLf & vbTab & "<tr id=""r_Description""")
-            writer.Write(CType(zLanguage, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            writer.Write(zLanguage.RowAttributes)
             writer.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             writer.Write(zLanguage.Description.FldCaption)
             writer.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -139,7 +139,7 @@ Public Class zLanguageedit
         End If
         If zLanguage.LanguageIcon.Visible Then
             writer.Write(vbCrLf & vbTab & "<tr id=""r_LanguageIcon""")
-            writer.Write(CType(zLanguage, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            writer.Write(zLanguage.RowAttributes)
             writer.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             writer.Write(zLanguage.LanguageIcon.FldCaption)
             writer.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")

@@ -321,7 +321,7 @@ Partial Public Class SiteManagementedit
                 SiteManagement.ID.QueryStringValue = ew_Get("ID")
             End If
             If ObjForm.GetValue("a_edit") <> "" Then
-                SiteManagement.CurrentAction = CStr(ObjForm.GetValue("a_edit")) ' Get action
+                SiteManagement.CurrentAction = ObjForm.GetValue("a_edit") ' Get action
                 LoadFormValues() ' Get form values
 
                 ' Validate form
