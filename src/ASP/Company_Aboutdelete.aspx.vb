@@ -104,7 +104,7 @@ Public Class Company_Aboutdelete
             ' The writes below read this row's attributes and display values, so reset, load and
             ' render the row before writing any cell.
             Company_About.ResetAttrs()
-            Company_About.RowType = 1
+            Company_About.RowType = EW_ROWTYPE_VIEW
             Company_About_delete.LoadRowValues(Company_About_delete.Recordset)
             Company_About_delete.RenderRow()
             __w.Write(vbCrLf & vbTab & "<tr")

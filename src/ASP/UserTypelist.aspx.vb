@@ -382,7 +382,7 @@ Namespace ASP
                 End If
 
                 ' Initialize aggregate
-                UserType.RowType = 6 ' Render aggregate row
+                UserType.RowType = EW_ROWTYPE_AGGREGATEINIT ' Render aggregate row
                 UserType.ResetAttrs()
                 UserType_list.RenderRow()
                 ' RowCnt restarts at 1 on each page. It numbers the rows and their anchors.
@@ -417,7 +417,7 @@ Namespace ASP
                             ' nothing is loaded.
                             UserType_list.LoadRowValues(UserType_list.Recordset) ' Load row values
                         End If
-                        UserType.RowType = 1 ' Render list row
+                        UserType.RowType = EW_ROWTYPE_VIEW ' Render list row
                         ' New String(2, 1) has upper bounds 2 and 1, giving 3 rows of name and
                         ' value pairs. They are mouse-over, mouse-out and click handlers for the
                         ' row.

@@ -181,7 +181,7 @@
 		End If
 
 	' Initialize aggregate
-	UserType.RowType = 6 ' Render aggregate row
+	UserType.RowType = EW_ROWTYPE_AGGREGATEINIT ' Render aggregate row
 	UserType.ResetAttrs()
 	UserType_list.RenderRow()
 	UserType_list.RowCnt = 0
@@ -204,7 +204,7 @@
 			Else
 				UserType_list.LoadRowValues(UserType_list.Recordset) ' Load row values
 			End If
-			UserType.RowType = 1 ' Render list row
+			UserType.RowType = EW_ROWTYPE_VIEW ' Render list row
 			EW_SETATTR(UserType.RowAttrs, New String(2, 1) {{"onmouseover", "ew_MouseOver(event, this);"}, {"onmouseout", "ew_MouseOut(event, this);"}, {"onclick", "ew_Click(event, this);"}})
 			UserType_list.RenderRow()
 			UserType_list.RenderListOptions()

@@ -372,7 +372,7 @@ Partial Public Class zLanguageedit
             End Select
 
             ' Render the record
-            zLanguage.RowType = 3 ' Render as Edit
+            zLanguage.RowType = EW_ROWTYPE_EDIT ' Render as Edit
             zLanguage.ResetAttrs()
             RenderRow()
         End Sub
@@ -504,7 +504,7 @@ Partial Public Class zLanguageedit
             '  View  Row
             '
 
-            If zLanguage.RowType = 1 Then
+            If zLanguage.RowType = EW_ROWTYPE_VIEW Then
 
                 ' LanguageID
                 zLanguage.LanguageID.ViewValue = zLanguage.LanguageID.CurrentValue
@@ -628,7 +628,7 @@ Partial Public Class zLanguageedit
                 zLanguage.Date_Edit.LinkCustomAttributes = ""
                 zLanguage.Date_Edit.HrefValue = ""
                 zLanguage.Date_Edit.TooltipValue = ""
-            ElseIf zLanguage.RowType = 3 Then ' Edit row
+            ElseIf zLanguage.RowType = EW_ROWTYPE_EDIT Then ' Edit row
 
                 '
                 '  Edit Row
@@ -686,12 +686,12 @@ Partial Public Class zLanguageedit
             End If
 
             ' Set up field titles for add, edit and search rows
-            If zLanguage.RowType = 2 OrElse zLanguage.RowType = 3 OrElse zLanguage.RowType = 4 Then
+            If zLanguage.RowType = EW_ROWTYPE_ADD OrElse zLanguage.RowType = EW_ROWTYPE_EDIT OrElse zLanguage.RowType = EW_ROWTYPE_SEARCH Then
                 zLanguage.SetupFieldTitles()
             End If
 
             ' Call Row Rendered event
-            If zLanguage.RowType <> 6 Then
+            If zLanguage.RowType <> EW_ROWTYPE_AGGREGATEINIT Then
                 zLanguage.Row_Rendered()
             End If
         End Sub
