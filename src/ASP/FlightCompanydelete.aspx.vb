@@ -9,12 +9,12 @@ Public Class FlightCompanydelete
     ''' These flags are shared, so the dependency list is built once by the first instance and
     ''' reused by every later request.
     ''' </summary>
-    Private Shared initialized As Boolean
-    Private Shared fileDependencies As Object
+    Private Shared __initialized As Boolean
+    Private Shared __fileDependencies As Object
 
     Public Sub New()
         Me.AppRelativeVirtualPath = "~/Admin/FlightCompanydelete.aspx"
-        If Not initialized Then
+        If Not __initialized Then
             Dim dependencies(5) As String
             dependencies(0) = "~/Admin/FlightCompanydelete.aspx"
             dependencies(1) = "~/Admin/ewmenu.ascx"
@@ -24,8 +24,8 @@ Public Class FlightCompanydelete
             dependencies(5) = "~/Admin/FlightCompanydelete.aspx.vb"
             ' The wrapped list is kept in the shared field and added to each instance in
             ' FrameworkInitialize.
-            fileDependencies = Me.GetWrappedFileDependencies(dependencies)
-            initialized = True
+            __fileDependencies = Me.GetWrappedFileDependencies(dependencies)
+            __initialized = True
         End If
         Me.Server.ScriptTimeout = 30000000
     End Sub
@@ -85,16 +85,16 @@ Public Class FlightCompanydelete
         ' Each record key becomes one hidden key_m field, so the post carries exactly the keys
         ' shown. A composite key arrives as a string array and is joined with commas; for example,
         ' {"3","7"} becomes "3,7".
-        For Each wrkrowcnt As Object In FlightCompany_delete.RecKeys
-            Dim wrkkey As String
-            If IsArray(wrkrowcnt) Then
-                wrkkey = String.Join(",", CType(wrkrowcnt, String()))
+        For Each recKey As Object In FlightCompany_delete.RecKeys
+            Dim keyValue As String
+            If IsArray(recKey) Then
+                keyValue = String.Join(",", CType(recKey, String()))
             Else
-                wrkkey = Convert.ToString(wrkrowcnt)
+                keyValue = Convert.ToString(recKey)
             End If
             writer.Write(vbCrLf & "<input type=""hidden"" name=""key_m"" id=""key_m"" value=""")
             ' Key values are HTML-encoded because they are placed inside a quoted attribute.
-            writer.Write(ew_HtmlEncode(wrkkey))
+            writer.Write(ew_HtmlEncode(keyValue))
             writer.Write(""" />" & vbCrLf)
         Next
         writer.Write(vbCrLf & "<table class=""ewGrid""><tr><td class=""ewGridContent"">" & vbCrLf & _
@@ -189,7 +189,7 @@ Public Class FlightCompanydelete
         BuildControlTree(Me)
         ' The pages and code files listed in the constructor are registered here as this page's
         ' file dependencies.
-        Me.AddWrappedFileDependencies(fileDependencies)
+        Me.AddWrappedFileDependencies(__fileDependencies)
     End Sub
 
     Public Overrides Function GetTypeHashCode() As Integer

@@ -69,8 +69,8 @@ Company_About_add.ValidateRequired = false; // no JavaScript validation
 emptywrk = True
 If ew_IsArrayList(Company_About.CompanyID.EditValue) Then ' Dropdown from db
 	alwrk = Company_About.CompanyID.EditValue
-	For i4 As Integer = 0 To alwrk.Count - 1
-		odwrk = CType(alwrk.Item(i4), OrderedDictionary)
+	For rowcntwrk As Integer = 0 To alwrk.Count - 1
+		odwrk = CType(alwrk.Item(rowcntwrk), OrderedDictionary)
 		If ew_SameStr(odwrk(0), Company_About.CompanyID.CurrentValue) Then
 			selwrk = " selected=""selected"""
 			emptywrk = False
@@ -131,19 +131,19 @@ emptywrk = True
 If ew_IsArrayList(Company_About.ApplicationIDs.EditValue) Then ' Dropdown from db
 	alwrk = Company_About.ApplicationIDs.EditValue
 	armultiwrk = Convert.ToString(Company_About.ApplicationIDs.CurrentValue).Split(",")
-	For i5 As Integer = 0 To alwrk.Count - 1
-		odwrk = CType(alwrk.Item(i5), OrderedDictionary)
+	For rowcntwrk As Integer = 0 To alwrk.Count - 1
+		odwrk = CType(alwrk.Item(rowcntwrk), OrderedDictionary)
 		selwrk = ""
-		For i6 As Integer = 0 To armultiwrk.GetUpperBound(0)
-			If ew_SameStr(odwrk(0), armultiwrk(i6)) Then
+		For i As Integer = 0 To armultiwrk.GetUpperBound(0)
+			If ew_SameStr(odwrk(0), armultiwrk(i)) Then
 				selwrk = " checked=""checked"""
 				emptywrk = False
 Exit For
 			End If
 		Next
-%><%= ew_RepeatColumnTable(alwrk.Count - 1, i5, 8, 1) %>
+%><%= ew_RepeatColumnTable(alwrk.Count - 1, rowcntwrk, 8, 1) %>
 <label><input type="checkbox" name="x_ApplicationIDs" id="x_ApplicationIDs" value="<%= ew_HtmlEncode(odwrk(0)) %>"<%= selwrk %><%= Company_About.ApplicationIDs.EditAttributes %> /><%= odwrk(1) %></label>
-<%= ew_RepeatColumnTable(alwrk.Count - 1, i5, 8, 2) %>
+<%= ew_RepeatColumnTable(alwrk.Count - 1, rowcntwrk, 8, 2) %>
 <%
 	Next
 End If

@@ -481,10 +481,10 @@ Partial Public Class Company_Aboutadd
         Sub GetUploadFiles()
 
             ' Get upload data
-            Dim lIdx As Integer = ObjForm.Index
+            Dim index As Integer = ObjForm.Index
             ObjForm.Index = 0
-            Dim isApply As Boolean = ew_NotEmpty(ObjForm.GetValue("a_confirm"))
-            ObjForm.Index = lIdx
+            Dim confirmPage As Boolean = ew_NotEmpty(ObjForm.GetValue("a_confirm"))
+            ObjForm.Index = index
         End Sub
 
         '

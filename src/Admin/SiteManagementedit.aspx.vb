@@ -380,10 +380,10 @@ Partial Public Class SiteManagementedit
         Sub GetUploadFiles()
             ' a_confirm is read from form index 0, and then the caller's index is put back so the
             ' field reads that follow are unaffected.
-            Dim iIndex As Integer = ObjForm.Index
+            Dim index As Integer = ObjForm.Index
             ObjForm.Index = 0
-            Dim bPostBack As Boolean = ew_NotEmpty(ObjForm.GetValue("a_confirm"))
-            ObjForm.Index = iIndex
+            Dim confirmPage As Boolean = ew_NotEmpty(ObjForm.GetValue("a_confirm"))
+            ObjForm.Index = index
 
             ' Get upload data
             ' Photo
@@ -392,7 +392,7 @@ Partial Public Class SiteManagementedit
             SiteManagement.Photo.Upload.RestoreDbFromSession()
             ' On a confirm post the upload is taken from session instead of being read from the
             ' form again.
-            If bPostBack Then
+            If confirmPage Then
                 SiteManagement.Photo.Upload.RestoreFromSession()
             Else
                 SiteManagement.Photo.Upload.SetForm(ObjForm)
