@@ -1001,12 +1001,7 @@ Partial Public Class Company_Aboutadd
         '
         Function AddRow(RsOld As System.Collections.Specialized.OrderedDictionary) As Boolean
             Dim bInsertRow As Boolean = False
-            Dim rs As System.Data.SqlClient.SqlDataReader
             Dim rsnew As New System.Collections.Specialized.OrderedDictionary
-            Dim sFilter As String = ""
-
-            ' Load db values from rsold
-            rs = Nothing
 
             ' Begin transaction
             If ew_NotEmpty(Company_About.CurrentDetailTable) Then Me.Conn.BeginTrans()
@@ -1043,8 +1038,7 @@ Partial Public Class Company_Aboutadd
             ' Call Row Inserting event
             ' Variables are reference type, updates to rsnew will effect parameters
 
-            Dim InsertRows As Boolean = Company_About.Row_Inserting(RsOld, rsnew)
-            If InsertRows Then
+            If Company_About.Row_Inserting(RsOld, rsnew) Then
                 Try
                     ' Insert record
                     Company_About.Insert(rsnew)

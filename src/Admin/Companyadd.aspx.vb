@@ -1800,8 +1800,6 @@ Public Class Companyadd
 
             ' Load db values from RsOld
             Dim RsNew As New OrderedDictionary()
-            Dim sFilter As String = ""
-            Dim RsChk As SqlDataReader = Nothing
             ' A transaction is opened only when a detail table is set, so the master row and its
             ' detail rows commit or roll back together. A plain add runs without one.
             If ew_NotEmpty(Company.CurrentDetailTable) Then
@@ -2001,7 +1999,6 @@ Public Class Companyadd
 
         ' Set up detail parms based on QueryString
         Public Sub SetUpDetailParms()
-            Dim bValidDetail As Boolean = False
 
             ' Get the keys for master table
             Dim sDetailTblVar As String = ""

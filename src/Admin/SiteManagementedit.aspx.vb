@@ -294,10 +294,7 @@ Partial Public Class SiteManagementedit
             Page_Unload()
             ParentPage.Page_Unloaded()
             ' Page_Redirecting may change or clear the target; an empty URL means no redirect.
-            Dim sRedirectUrl As String = url
-
-            ' Page Redirecting event
-            Page_Redirecting(sRedirectUrl)
+            Page_Redirecting(url)
 
             ' Dispose objects
             Conn.Dispose()
@@ -305,10 +302,10 @@ Partial Public Class SiteManagementedit
             Users.Dispose()
 
             ' Go to URL if specified
-            If ew_NotEmpty(sRedirectUrl) Then
+            If ew_NotEmpty(url) Then
                 ' Clearing drops buffered output so only the redirect is sent.
                 System.Web.HttpContext.Current.Response.Clear()
-                System.Web.HttpContext.Current.Response.Redirect(sRedirectUrl)
+                System.Web.HttpContext.Current.Response.Redirect(url)
             End If
         End Sub
 

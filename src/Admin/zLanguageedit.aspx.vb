@@ -294,10 +294,9 @@ Partial Public Class zLanguageedit
 
             ' Global page unloaded event
             Me.ParentPage.Page_Unloaded()
-            Dim sRedirectUrl As String = url
             ' Page_Redirecting can change or clear the target; an empty URL releases resources
             ' without redirecting, which is how Dispose ends the page.
-            Page_Redirecting(sRedirectUrl)
+            Page_Redirecting(url)
 
             ' Close connection
             Me.Conn.Dispose()
@@ -305,14 +304,14 @@ Partial Public Class zLanguageedit
             Users.Dispose()
 
             ' Go to URL if specified
-            If ew_NotEmpty(sRedirectUrl) Then
+            If ew_NotEmpty(url) Then
                 ' Discards the output buffered so far, since Response.Buffer is set on load, so
                 ' only the redirect is sent.
                 System.Web.HttpContext.Current.Response.Clear()
                 ' Response.Redirect ends the request, so nothing after a terminating call in
                 ' Page_Init or Page_Main runs; that is why the connection and table objects are
                 ' disposed before this point.
-                System.Web.HttpContext.Current.Response.Redirect(sRedirectUrl)
+                System.Web.HttpContext.Current.Response.Redirect(url)
             End If
         End Sub
 
@@ -346,7 +345,6 @@ Partial Public Class zLanguageedit
             End If
 
             ' Perform action based on action code
-            Dim sReturnUrl As String
             Select Case zLanguage.CurrentAction
                 Case "I" ' Get a record to display
                     ' Both a missing row and a failed query make LoadRow return False, and both
@@ -361,8 +359,7 @@ Partial Public Class zLanguageedit
                         ' The success message is kept in session, so it still shows after the
                         ' redirect to the return URL.
                         Me.SuccessMessage = Language.Phrase("UpdateSuccess") ' Update success
-                        sReturnUrl = zLanguage.ReturnUrl
-                        Page_Terminate(sReturnUrl) ' Return to caller
+                        Page_Terminate(zLanguage.ReturnUrl) ' Return to caller
                     Else
                         zLanguage.EventCancelled = True ' Event cancelled
                         ' Keeps the user's input on screen after a failed or cancelled update
@@ -720,7 +717,6 @@ Partial Public Class zLanguageedit
         Public Function EditRow() As Boolean
             Dim bEditRow As Boolean = False
             Dim dr As SqlDataReader = Nothing
-            Dim dr1 As SqlDataReader = Nothing
             Dim row As System.Collections.Specialized.OrderedDictionary
             Dim rnew As System.Collections.Specialized.OrderedDictionary
             row = Nothing
